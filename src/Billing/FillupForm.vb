@@ -621,7 +621,7 @@ Public Class FillupForm
             DGV.ClearSelection()
             DGV.Rows(RightClickRowIndex).Cells(RightClickColIndex).Selected = True
 
-            Dim CustomerCollection = (From inp In CustomerTable Select inp.Field(Of UInt32)("ID").ToString()).ToArray
+            Dim CustomerCollection = (From inp In CustomerTable Select ID = inp.Field(Of UInt32)("ID").ToString()).ToArray
             ToolStripComboBox1.Items.Clear()
             ToolStripComboBox1.Items.AddRange(CustomerCollection)
             ' Cell 1 holds the row's CustomerID. Removing it from the list keeps the transaction's

@@ -124,8 +124,8 @@ Public Class Master
         ' the grid.
         DataGridView1.Columns("ID").ReadOnly = True
         DataGridView1.Columns("Transactions").ReadOnly = True
-        DataGridView1.Columns("ZentatoArmatureBalance").ReadOnly = True
-        DataGridView1.Columns("ZentatoFanBalance").ReadOnly = True
+        DataGridView1.Columns("JalkeArmatureBalance").ReadOnly = True
+        DataGridView1.Columns("JalkeFanBalance").ReadOnly = True
         DataGridView1.Columns("TotalBill").ReadOnly = True
         DataGridView1.Columns("TotalReceit").ReadOnly = True
         DataGridView1.Columns("Balance").ReadOnly = True

@@ -1,0 +1,4 @@
+Namespace Billing
+Public Class Customer
+End Class
+End Namespace
