@@ -337,11 +337,13 @@ Public Class FillupForm
             If IDChangeEvent = True Then
                 ' The UInt32 CustomerID is compared as a Double parsed from the text box. Rows are
                 ' sorted newest first, which HideExtraRows relies on.
-                Dim RowCollection = (From inp As DataRow In TransactionsTable Where inp.Field(Of UInt32)("CustomerID") = CType(CustIDTextBox.Text, Double) Order By inp.Field(Of Date)("Timestamp") Descending)
+                ' Mono's AsDataView throws on a LINQ query, so each grid gets a DataView filtered and
+                ' sorted by expression.
+                Dim RowFilter As String = "CustomerID = " & CType(CustIDTextBox.Text, Double)
 
-                DataGridView1.DataSource = RowCollection.AsDataView
+                DataGridView1.DataSource = New DataView(TransactionsTable, RowFilter, "Timestamp DESC", DataViewRowState.CurrentRows)
 
-                DataGridView2.DataSource = RowCollection.AsDataView
+                DataGridView2.DataSource = New DataView(TransactionsTable, RowFilter, "Timestamp DESC", DataViewRowState.CurrentRows)
 
                 FetchCustomer(CurCust)
                 TotalBalanceTextBox.Text = CStr(CurCust("Balance"))
@@ -373,11 +375,9 @@ Public Class FillupForm
 
     Private Sub AllTransCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles AllTransCheckBox.CheckedChanged
         If AllTransCheckBox.Checked = True Then
-            Dim RowCollection = (From inp As DataRow In TransactionsTable Order By inp.Field(Of Date)("Timestamp") Descending)
+            DataGridView1.DataSource = New DataView(TransactionsTable, "", "Timestamp DESC", DataViewRowState.CurrentRows)
 
-            DataGridView1.DataSource = RowCollection.AsDataView
-
-            DataGridView2.DataSource = RowCollection.AsDataView
+            DataGridView2.DataSource = New DataView(TransactionsTable, "", "Timestamp DESC", DataViewRowState.CurrentRows)
             TotalBalanceTextBox.Text = ""
             JalkeBalanceTextBox.Text = ""
             JalkeBalanceFanTextBox.Text = ""
@@ -559,10 +559,11 @@ Public Class FillupForm
     Public Sub SearchUniqueID()
 
         ' This is a substring match, so an empty search text matches every transaction.
-        Dim FoundTransaction = From inp In TransactionsTable Where inp.Field(Of String)("UniqueID").Contains(SearchUniqueIDTextBox.Text)
+        ' Quotes are doubled and the LIKE wildcards bracketed, so the typed text matches as it is.
+        Dim FoundTransaction As String = String.Format("UniqueID LIKE '*{0}*'", System.Text.RegularExpressions.Regex.Replace(SearchUniqueIDTextBox.Text.Replace("'", "''"), "[\[\]*%]", "[$0]"))
 
-        DataGridView1.DataSource = FoundTransaction.AsDataView
-        DataGridView2.DataSource = FoundTransaction.AsDataView
+        DataGridView1.DataSource = New DataView(TransactionsTable, FoundTransaction, "", DataViewRowState.CurrentRows)
+        DataGridView2.DataSource = New DataView(TransactionsTable, FoundTransaction, "", DataViewRowState.CurrentRows)
         ' This sets the customer ID from the first row of the table's default view, not from the
         ' filtered search result.
         CustIDTextBox.Text = TransactionsTable.DefaultView(0)("CustomerID")
