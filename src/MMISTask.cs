@@ -1,7 +1,6 @@
 using CMN;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using SQL;
 
 /// <summary>
 /// A queued portal job read from a Record; the job kind comes from the "type" field, and at most

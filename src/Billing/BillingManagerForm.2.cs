@@ -1,4 +1,3 @@
-using DBMapper.Query;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -18,13 +17,13 @@ namespace Billing {
 					: KDC.RemoteServer.Provider.All.FirstOrDefault(x => x.ProviderId == lockIn.To || x.GroupId == lockIn.To || x.TINNumber == lockIn.To);
 				// Only billed lines with a positive PAId contribute authorizations. Distinct drops
 				// repeated Info values shared by several lines.
-				var paProviders = service.Where(x => x.Bill && x.Info != null && x.Info.PAId > 0).Select(x => x.Info).Distinct().ToList();
+				var paProviders = service.Where(x => x.Bill && x.Pa != null && x.Pa.PAId > 0).Select(x => x.Pa).Distinct().ToList();
 				var services = service.Where(s => s.Bill).ToList();
 				// Units, amounts and aid types cover every line in the group, billed or not.
 				// Programs and PA columns count only billed lines.
-				var TotalUnits = service.Sum(x => x.Unit);
-				var toBill = service.Sum(x => x.Amount);
-				var paid = service.Sum(x => x.AmountPaid);
+				var TotalUnits = service.Sum(x => x.Units);
+				var toBill = service.Sum(x => x.ToBill);
+				var paid = service.Sum(x => x.Paid);
 				var Aids = service.Select(x => x.MedicaidType).Distinct().ToList();
 				var programs = service.Where(x => x.Bill).Select(x => x.Medicaid).Distinct().ToList();
 				var list = new List<string>();

@@ -7,20 +7,16 @@ using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
 using sql;
-using utils;
 using Common;
-using Common.UI;
 
-using TELBELIA;
+using RemoteServer = TELBELIA.RemoteServer;
 using TELBELIA.RemoteServer;
 
-using KDCFTPUtils;
 
 using X12N;
 
 using iTextSharp.text.pdf;
 using iTextSharp.text.pdf.parser;
-using Config = Common.Config;
 
  
 using Excel = Microsoft.Office.Interop.Excel;

@@ -36,6 +36,11 @@ namespace Billing
             }
         }
 
+        public static void Reset()
+        {
+            all_.Clear();
+        }
+
         private static Rate Get(string s)
         {
             return all_.ContainsKey(s) ? all_[s] : null;

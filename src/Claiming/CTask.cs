@@ -1,6 +1,5 @@
 using System;
 using CMN;
-using Security;
 
 namespace Claiming
 {

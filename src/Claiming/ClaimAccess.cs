@@ -5,6 +5,7 @@ using System.Data;
 using System.Data.SqlClient;
 using CMN;
 
+[DBTable("billing.all_claims")]
 public class RAClaim : DBItem<RAClaim>
 {
 	public string Provider
@@ -329,6 +330,22 @@ namespace Claiming
 		{
 			get { return getString( "MiddleName" ); }
 			set { set( "MiddleName", value ); }
+		}
+		public string FullName
+		{
+			get { return ( LastName + ", " + FirstName + " " + MiddleName ).Trim(); }
+		}
+		public string Name
+		{
+			get { return ProviderName; }
+		}
+		public string Provider
+		{
+			get { return Ref; }
+		}
+		public string Phone
+		{
+			get { return getString( "Phone" ); }
 		}
 		/// <summary>
 		/// This reads the Value of a nullable date, so a row with no StartDate throws here. The

@@ -1,4 +1,4 @@
-using DBB;
+using CMN;
 
 namespace Claiming
 {

@@ -1,5 +1,5 @@
 using System;
-using DBB;
+using CMN;
 
 namespace Claiming
 {

@@ -40,6 +40,7 @@ namespace MMIS
         /// <summary>
         /// A queued billing task stored as a database row. The XML in "task" is only read by Parse.
         /// </summary>
+        [CMN.DBTable("billing.tasks")]
         public class Task : CMN.DBItem<Task>
         {
             public CMN.Record rec = null;
@@ -151,7 +152,7 @@ namespace MMIS
         }
         RemitanceManager remitance_ = null;
         EligibilityManager eligibility_ = null;
-        string signin = "https://www.mmis.georgia.gov/portal/SignInPage.aspx";
+        string signin = System.Configuration.ConfigurationManager.AppSettings["MMISSignIn"];
         public bool DownloadFile = false;
 
         public NewRobot(WebBrowser web, string provider) : base(web)

@@ -1,11 +1,7 @@
 using System;
 using System.Windows.Forms;
 using System.Threading;
-using MetaData;
 using Common;
-using MMIS.Robot;
-using DataAccess;
-using DBMapper;
 using WR;
 
 namespace MMIS

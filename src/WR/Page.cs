@@ -1,9 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using Utils;
-using KDCFTPUtils;
-using WebRobot;
 
 
 namespace WR
