@@ -8,10 +8,14 @@ cd "$(dirname "$0")"
 PROJECTS=(
   src/App.vbproj
   tests/App.Tests/App.Tests.vbproj
+  BillingManager/BillingManager.csproj
+  MMISRobot/MMISRobot.csproj
+  tests/Billing.Tests/Billing.Tests.csproj
 )
 # Every test assembly, run by xunit.console.
 TESTS=(
   tests/App.Tests/bin/Release/net48/App.Tests.dll
+  tests/Billing.Tests/bin/Release/net48/Billing.Tests.dll
 )
 
 for project in "${PROJECTS[@]}"; do
