@@ -31,3 +31,6 @@ GRANT ALL ON kdcbilling.* TO 'billing'@'localhost';
 -- Eligibility from 271 files: one row per client and 271 date, and the clients' lock-ins
 CREATE TABLE IF NOT EXISTS billing.medicaideligibility (id INT AUTO_INCREMENT PRIMARY KEY, member VARCHAR(20), date DATE, lastname VARCHAR(50), firstname VARCHAR(50), middle VARCHAR(50), address1 VARCHAR(200), address2 VARCHAR(50), city VARCHAR(50), state VARCHAR(10), zip VARCHAR(20), dob DATE, codes VARCHAR(500), provider VARCHAR(20), provider_name VARCHAR(100), provider_type VARCHAR(50));
 CREATE TABLE IF NOT EXISTS billing.lockin (id INT AUTO_INCREMENT PRIMARY KEY, medicaid VARCHAR(20), type VARCHAR(50), reference VARCHAR(20), name VARCHAR(100), phone VARCHAR(20), effectivedate DATE, enddate DATE);
+
+-- Providers of services by the provider code of billing.service (the monthly statistics report's rows)
+CREATE TABLE IF NOT EXISTS billing.serviceprovider (id INT AUTO_INCREMENT PRIMARY KEY, code VARCHAR(20), name VARCHAR(100));
