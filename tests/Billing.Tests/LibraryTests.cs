@@ -53,6 +53,39 @@ namespace Billing.Tests
         }
     }
 
+    [Collection("db")]
+    public class TaskAndPATests
+    {
+        [Fact]
+        public void TaskIsLoadedByIdAndUid()
+        {
+            string error = "";
+            var task = new NewRobot.Task(new VoidClaim(5, "P1").XML, "P1", 2);
+            Assert.True(task.DBSave(CMN.Adapt.Open, null, ref error), error);
+            var loaded = NewRobot.Task.Load((uint)task.Id, null, CMN.Adapt.Open);
+            Assert.True(loaded.Parse());
+            Assert.True(loaded.IsVoid);
+            Assert.Null(NewRobot.Task.Load((uint)task.Id, "other", CMN.Adapt.Open));
+            Assert.True(task.DBDelete(CMN.Adapt.Open, null, ref error), error);
+        }
+
+        [Fact]
+        public void PAIsFoundByMemberDateAndProcedure()
+        {
+            Db.Run("delete from billing.paprovider where MemberId='LIB1'");
+            Db.Run("insert into billing.paprovider (MemberId, PANumber, Codes, StartDate, EndDate) values ('LIB1','late','T1019-U1,S5102','2030-01-05','2030-02-01'), ('LIB1','early','T1019','2030-01-01','2030-01-10')");
+            Claiming.PAProvider.Reset();
+            Assert.True(Claiming.PAProvider.Load(CMN.Adapt.Open));
+            Assert.True(Claiming.PAProvider.HasAny("LIB1"));
+            Assert.False(Claiming.PAProvider.HasAny("LIB2"));
+            Assert.Equal("early", Claiming.PAProvider.Find(new DateTime(2030, 1, 10), "LIB1", "T1019").PANumber);
+            var late = Claiming.PAProvider.Find(new DateTime(2030, 1, 11), "LIB1", "T1019");
+            Assert.Equal("T1019-U1", late.CodesText("T1019"));
+            Assert.Equal("S5102", late.CodesText("S5102"));
+            Assert.Null(Claiming.PAProvider.Find(new DateTime(2030, 2, 2), "LIB1", "T1019"));
+        }
+    }
+
     public class RateTests
     {
         static Rate Get(Procedure.Codes proc, uint units, uint level, int year = 2015) { return Rate.Get(proc, units, level, new DateTime(year, 1, 1)); }
