@@ -23,6 +23,7 @@ namespace Billing
             var texts = new Dictionary<string, string>();
             string filter = openFile.Filter;
             openFile.Filter = string.Format("X12 {0} files (*.{0})|*.{0}|All files (*.*)|*.*", extension);
+            openFile.FilterIndex = 1;
             openFile.Multiselect = true;
             if (openFile.ShowDialog() == DialogResult.OK)
                 foreach (var fileName in openFile.FileNames) texts[fileName] = File.ReadAllText(fileName);

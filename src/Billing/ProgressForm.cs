@@ -6,7 +6,7 @@ namespace Billing
 {
     /// <summary>
     /// A small window with a line of text and a progress bar, shown while an import works on the
-    /// window's own thread; each call repaints it at once.
+    /// window's own thread; each call lets the window's pending messages run, so it appears and repaints.
     /// </summary>
     public class ProgressForm : Form
     {
@@ -25,10 +25,10 @@ namespace Billing
             Controls.Add(text_);
         }
 
-        public void SetTitle(string title) { Text = title; Refresh(); }
-        public void SetText(string text) { text_.Text = text; Refresh(); }
+        public void SetTitle(string title) { Text = title; Application.DoEvents(); }
+        public void SetText(string text) { text_.Text = text; Application.DoEvents(); }
         public void SetRange(int min, int max) { bar_.Minimum = min; bar_.Maximum = Math.Max(min, max); }
-        public void SetProgress(int value) { bar_.Value = Math.Max(bar_.Minimum, Math.Min(bar_.Maximum, value)); Refresh(); }
+        public void SetProgress(int value) { bar_.Value = Math.Max(bar_.Minimum, Math.Min(bar_.Maximum, value)); Application.DoEvents(); }
         public void Stop() { Close(); }
     }
 }
