@@ -145,8 +145,8 @@ Public Class FillupForm
         ' This must be set before the radio button and combo changes below, because their handlers
         ' do nothing until FormLoaded is True.
         FormLoaded = True
-        DataGridView1.DataSource = TransactionsTable
-        DataGridView2.DataSource = TransactionsTable
+        DataGridView1.DataSource = New DataView(TransactionsTable)
+        DataGridView2.DataSource = New DataView(TransactionsTable)
 
         ' Grid 1 is the armature view. Columns 15 to 25 are the fan columns, from FanRate to the
         ' fan Jalke remaining count, in the positional order used by Rows.Add in
@@ -337,13 +337,14 @@ Public Class FillupForm
             If IDChangeEvent = True Then
                 ' The UInt32 CustomerID is compared as a Double parsed from the text box. Rows are
                 ' sorted newest first, which HideExtraRows relies on.
-                ' Mono's AsDataView throws on a LINQ query, so each grid gets a DataView filtered and
-                ' sorted by expression.
+                ' Mono's AsDataView throws on a LINQ query, and Mono's grid rebuilds its columns
+                ' (showing the hidden ones again) on a new DataSource, so each grid's own view is
+                ' filtered and sorted by expression.
                 Dim RowFilter As String = "CustomerID = " & CType(CustIDTextBox.Text, Double)
 
-                DataGridView1.DataSource = New DataView(TransactionsTable, RowFilter, "Timestamp DESC", DataViewRowState.CurrentRows)
+                DataGridView1.DataSource.RowFilter = RowFilter : DataGridView1.DataSource.Sort = "Timestamp DESC"
 
-                DataGridView2.DataSource = New DataView(TransactionsTable, RowFilter, "Timestamp DESC", DataViewRowState.CurrentRows)
+                DataGridView2.DataSource.RowFilter = RowFilter : DataGridView2.DataSource.Sort = "Timestamp DESC"
 
                 FetchCustomer(CurCust)
                 TotalBalanceTextBox.Text = CStr(CurCust("Balance"))
@@ -375,9 +376,9 @@ Public Class FillupForm
 
     Private Sub AllTransCheckBox_CheckedChanged(sender As Object, e As EventArgs) Handles AllTransCheckBox.CheckedChanged
         If AllTransCheckBox.Checked = True Then
-            DataGridView1.DataSource = New DataView(TransactionsTable, "", "Timestamp DESC", DataViewRowState.CurrentRows)
+            DataGridView1.DataSource.RowFilter = "" : DataGridView1.DataSource.Sort = "Timestamp DESC"
 
-            DataGridView2.DataSource = New DataView(TransactionsTable, "", "Timestamp DESC", DataViewRowState.CurrentRows)
+            DataGridView2.DataSource.RowFilter = "" : DataGridView2.DataSource.Sort = "Timestamp DESC"
             TotalBalanceTextBox.Text = ""
             JalkeBalanceTextBox.Text = ""
             JalkeBalanceFanTextBox.Text = ""
@@ -562,8 +563,8 @@ Public Class FillupForm
         ' Quotes are doubled and the LIKE wildcards bracketed, so the typed text matches as it is.
         Dim FoundTransaction As String = String.Format("UniqueID LIKE '*{0}*'", System.Text.RegularExpressions.Regex.Replace(SearchUniqueIDTextBox.Text.Replace("'", "''"), "[\[\]*%]", "[$0]"))
 
-        DataGridView1.DataSource = New DataView(TransactionsTable, FoundTransaction, "", DataViewRowState.CurrentRows)
-        DataGridView2.DataSource = New DataView(TransactionsTable, FoundTransaction, "", DataViewRowState.CurrentRows)
+        DataGridView1.DataSource.RowFilter = FoundTransaction : DataGridView1.DataSource.Sort = ""
+        DataGridView2.DataSource.RowFilter = FoundTransaction : DataGridView2.DataSource.Sort = ""
         ' This sets the customer ID from the first row of the table's default view, not from the
         ' filtered search result.
         CustIDTextBox.Text = TransactionsTable.DefaultView(0)("CustomerID")

@@ -5,7 +5,8 @@ Public Class Master
 
 #Region "Button Clicks"
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        If (NameTextBox.Text.Trim.Length = 0) Then
+        ' "Input Text" is the placeholder that an emptied name box shows.
+        If (NameTextBox.Text.Trim.Length = 0 Or NameTextBox.Text = "Input Text") Then
             MsgBox("Enter Customer Name")
         ElseIf (CityCombo.Text.Trim.Length = 0) Then
             MsgBox("Select or type City")

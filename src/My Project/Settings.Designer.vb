@@ -7,6 +7,15 @@ Namespace My
 
         Private Shared defaultInstance As MySettings = CType(Global.System.Configuration.ApplicationSettingsBase.Synchronized(New MySettings()), MySettings)
 
+        ' Mono's settings provider saves a setting that still holds its default value as empty,
+        ' so every value is set again before the save.
+        Public Overrides Sub Save()
+            For Each Value As Global.System.Configuration.SettingsPropertyValue In PropertyValues
+                Value.PropertyValue = Value.PropertyValue
+            Next
+            MyBase.Save()
+        End Sub
+
         Public Shared ReadOnly Property [Default]() As MySettings
             Get
                 Return defaultInstance

@@ -76,6 +76,9 @@ Public Class WorkshopTests
         AddJob("AA01", 1, 1, Now, 1, 0)
         AddJob("AB01", 1, 2, Now, 1, 0)
         Using F As New FillupForm
+            ' As FillupForm_Shown binds them.
+            F.DataGridView1.DataSource = New DataView(TransactionsTable)
+            F.DataGridView2.DataSource = New DataView(TransactionsTable)
             F.SearchUniqueIDTextBox.Text = "AB"
             Assert.Equal("AB01", CType(F.DataGridView1.DataSource, DataView)(0)("UniqueID"))
             Assert.Equal(1, CType(F.DataGridView2.DataSource, DataView).Count)
