@@ -30,8 +30,7 @@ namespace Billing.Tests
             Db.Run("insert into billing.remote_provider (provider_id, national, name) values ('RPTLOCK', 'RPTLOCK', 'Lock-In Clinic')");
             Db.Run("insert into billing.serviceprovider (code, name) values ('RPTA', 'Sunrise Day'), ('RPTB', 'Helping Hands')");
             ServiceCache.Reset(); RACache.Reset(); RACache.ResetRecent(); Claiming.PAProvider.Reset(); MedicaidEligibility.LockIn.Reset();
-            foreach (var t in new[] { typeof(KDC.RemoteServer.Provider), typeof(TELBELIA.RemoteServer.Provider) })
-                t.GetField("all_", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, null);
+            typeof(KDC.RemoteServer.Provider).GetField("all_", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, null);
         }
 
         public void Dispose()
