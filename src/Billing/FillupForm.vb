@@ -482,6 +482,8 @@ Public Class FillupForm
                 Next
             Else
                 MsgBox("Incorrect Password")
+                ' A wrong password leaves the box unchecked, so the transfer menu stays locked too.
+                CheckBox2.Checked = False
                 Exit Sub
             End If
 
