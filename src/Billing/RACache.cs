@@ -105,8 +105,8 @@ namespace Billing {
     /// For a single key, recent lines whose ICN already appears in the regular cache are left out.
     /// </summary>
     public static List<Claiming.RALine> Get(EventKey key) {
-      var lines = cache.Get(key);
-      var recent = recentCache.Get(key);
+      var lines = cache.Get(key).ToList();
+      var recent = recentCache.Get(key).ToList();
       recent.RemoveAll(r => lines.Any(l => l.ICN == r.ICN));
       if (recent.Any()) lines.AddRange(recent);
       return lines;

@@ -11,7 +11,7 @@ using System.Reflection;
 using MySqlConnector;
 
 /// <summary>A date that can be null; Value throws when there is none.</summary>
-public class DTime
+public class DTime : IComparable<DTime>
 {
     private readonly DateTime? v_;
     public DTime(DateTime? d) { v_ = d; }
@@ -19,6 +19,8 @@ public class DTime
     public DateTime Date { get { return v_.Value.Date; } }
     public bool HasValue { get { return v_.HasValue; } }
     public static implicit operator DTime(DateTime? d) { return d.HasValue ? new DTime(d) : null; }
+    /// <summary>By date, so that Min and Max of dates work.</summary>
+    public int CompareTo(DTime other) { return Nullable.Compare(v_, other.v_); }
 
     /// <summary>"MM{sep}dd{sep}yyyy"; an empty string when there is no date.</summary>
     public static string ToMMddyyyy(DTime d, string sep)

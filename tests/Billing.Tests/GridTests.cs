@@ -58,14 +58,21 @@ namespace Billing.Tests
             var day = new DateTime(2031, 3, 5);
             Db.Run("delete from billing.raline where medicaid='GRD1'; delete from kdcbilling.recent_raline where medicaid='GRD1'; delete from kdcbilling.claim_error where icn in (71,72)");
             Db.Run("insert into billing.raline (icn, servicedate, provider, medicaid, paid) values (71, @p0, 'P1', 'GRD1', 10)", day);
-            Db.Run("insert into kdcbilling.recent_raline (icn, servicedate, provider, medicaid, paid) values (71, @p0, 'P1', 'GRD1', 10), (72, @p0, 'P1', 'GRD1', 0)", day);
+            Db.Run("insert into kdcbilling.recent_raline (icn, servicedate, provider, medicaid, paid) values (71, @p0, 'P1', 'GRD1', 10), (72, @p0, 'P1', 'GRD1', 5)", day);
             Db.Run("insert into kdcbilling.claim_error (icn, servicedate, code, description) values (72, @p0, 'B7', 'x'), (72, @p0, '16', 'y')", day);
             RACache.Reset(); RACache.ResetRecent();
             RACache.Validate(Adapt.Open, day, day);
 
-            var lines = RACache.Get(new EventKey { Date = day, Provider = "P1", Medicaid = "GRD1" });
+            var key = new EventKey { Date = day, Provider = "P1", Medicaid = "GRD1" };
+            var lines = RACache.Get(key);
             Assert.Equal(new ulong[] { 71, 72 }, lines.Select(l => l.ICN));
             Assert.Equal("B7,16", lines[1].EOB);
+
+            // Reading the key again and resetting the regular cache keeps the recent payment.
+            RACache.Get(key);
+            RACache.Reset();
+            RACache.Validate(Adapt.Open, day, day);
+            Assert.Equal(15, RACache.Get(key).Sum(l => l.Paid));
         }
     }
 

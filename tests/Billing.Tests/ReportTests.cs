@@ -63,6 +63,9 @@ namespace Billing.Tests
         [Fact]
         public void ExcelButtonShowsOneRowPerGroupWithSeventeenColumns()
         {
+            // RPT2's two lines are covered by two PAs; its PA range runs from the first start to the last end.
+            Db.Run("insert into billing.paprovider (MemberId, PANumber, Codes, StartDate, EndDate) values ('RPT2', 'PA61', 'T1019', @p0, @p0), ('RPT2', 'PA62', 'T1019', @p1, @p2)", Day.AddDays(2), Day.AddDays(3), Day.AddDays(23));
+            Claiming.PAProvider.Reset();
             using (var form = Open())
             {
                 ((Button)form.Controls.Find("button40", true)[0]).PerformClick();
@@ -73,6 +76,7 @@ namespace Billing.Tests
                 Assert.Equal(new[] { " 1 ", " SMITH, ANNA ", " RPT1 ", " RPTA ", " S5102 ", "  ", " 2 ", " 2 ", " $100.9 ", " $50.45 " }, grid.Rows[1].Cells.Cast<DataGridViewCell>().Take(10).Select(c => c.Value));
                 Assert.Equal(" Lock-In Clinic ", grid.Rows[1].Cells[11].Value);
                 Assert.Equal("  ", grid.Rows[2].Cells[11].Value);
+                Assert.Equal(" 03/09/2033-03/30/2033 ", grid.Rows[2].Cells[15].Value);
                 window.Close();
             }
         }
