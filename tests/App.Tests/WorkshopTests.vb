@@ -133,6 +133,43 @@ Public Class WorkshopTests
     End Sub
 
     <Fact>
+    Public Sub Passwords_ChangeOnlyWithTheCurrentOne()
+        Dim OldMaster As String = My.Settings.MasterPassword, OldLogin As String = My.Settings.LoginPassword
+        Dim Answers As New Queue(Of String)
+        ' The dialogs are modal: a timer types the next answer into the open password box and
+        ' clicks OK, and closes each message box.
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               Dim F As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                               If TypeOf F Is Master Then Return
+                               If F.Text.StartsWith("Change ") Then
+                                   F.Controls.OfType(Of TextBox)().First().Text = Answers.Dequeue()
+                                   F.AcceptButton.PerformClick()
+                               Else
+                                   F.Close()
+                               End If
+                           End Sub
+        Try
+            Using M As New Master
+                M.Show()
+                T.Start()
+                Answers.Enqueue("wrong")
+                M.Button3.PerformClick()
+                Assert.Equal(OldMaster, My.Settings.MasterPassword)
+                Answers.Enqueue(OldLogin)
+                Answers.Enqueue("clerk")
+                M.Button4.PerformClick()
+                Assert.Equal("clerk", My.Settings.LoginPassword)
+            End Using
+        Finally
+            T.Dispose()
+            My.Settings.MasterPassword = OldMaster
+            My.Settings.LoginPassword = OldLogin
+            My.Settings.Save()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Customer_WithNoTransactions()
         AddCustomer(1, "Ravi", "Pune")
         AddCustomer(2, "Anil", "Nasik")

@@ -165,4 +165,26 @@ namespace Billing.Tests
             Assert.Empty(MonthlyBalanceReport.CreateBiMonth(new DateTime(2024, 2, 1), new DateTime(2024, 1, 1)));
         }
     }
+
+    public class RobotWindowTests
+    {
+        [Fact]
+        public void RunLogsEachCommandLineAndClearEmptiesTheLog()
+        {
+            using (var window = new RobotWindow("P100"))
+            {
+                window.Show();
+                var log = (System.Windows.Forms.TextBox)window.Controls.Find("teLog", true)[0];
+                window.Controls.Find("teCmd", true)[0].Text = "check: <input name=USERNAME> U\r\nno colon here\r\ndo: value: U demo";
+                ((System.Windows.Forms.Button)window.Controls.Find("button3", true)[0]).PerformClick();
+                // The window's timer hands the robot's log to the text box once a second.
+                for (var until = DateTime.Now.AddSeconds(5); log.Text == "" && DateTime.Now < until; System.Threading.Thread.Sleep(50))
+                    System.Windows.Forms.Application.DoEvents();
+                // Under Mono the browser holds no page, so the check finds nothing.
+                Assert.Equal("\r\ncheck <input name=USERNAME> U\r\nnone\r\ndo: value: U demo\r\ndone", log.Text);
+                ((System.Windows.Forms.Button)window.Controls.Find("button2", true)[0]).PerformClick();
+                Assert.Equal("", log.Text);
+            }
+        }
+    }
 }

@@ -37,7 +37,7 @@ namespace Billing.Tests
         {
             Db.Run("delete from billing.client where medicaid like 'RPT%'; delete from billing.service where medicaid like 'RPT%'; delete from billing.raline where medicaid like 'RPT%'");
             Db.Run("delete from billing.all_claims where member like 'RPT%'; delete from billing.paprovider where MemberId like 'RPT%'; delete from billing.lockin where medicaid like 'RPT%'");
-            Db.Run("delete from billing.remote_provider where provider_id like 'RPT%'; delete from billing.serviceprovider where code like 'RPT%'");
+            Db.Run("delete from billing.remote_provider where provider_id like 'RPT%'; delete from billing.serviceprovider where code like 'RPT%'; delete from billing.mmis_security where provider like 'RPT%'");
         }
 
         /// <summary>The form for Day..Day+3, shown, so its grid is filled and its buttons can be clicked.</summary>
@@ -138,6 +138,27 @@ namespace Billing.Tests
             Db.Run("insert into billing.tasks (task, provider) values ('check', 'RPTA'), ('claim status', 'RPTB')");
             using (var form = new BillingManagerForm()) Click(form, "removeAllTasksToolStripMenuItem");
             Assert.Equal(0L, Convert.ToInt64(DB.Select("select count(*) from billing.tasks", Adapt.Open).Rows[0][0]));
+        }
+
+        [Fact]
+        public void ShowPasswordsListsEachProvidersUserAndPassword()
+        {
+            Db.Run("insert into billing.mmis_security (provider, username, password) values ('RPTA', 'ann', 'pw1'), ('RPTB', 'ben', 'pw2')");
+            string text = null;
+            // The message box is modal; a timer reads its text and closes it.
+            using (var timer = new Timer { Interval = 300 })
+            {
+                timer.Tick += (s, e) =>
+                {
+                    var box = Application.OpenForms.Cast<Form>().LastOrDefault(f => f.Text == "MMIS Passwords");
+                    if (box == null) return;
+                    text = (string)box.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(box);
+                    box.Close();
+                };
+                timer.Start();
+                using (var form = new BillingManagerForm()) Click(form, "showPasswordsToolStripMenuItem");
+            }
+            Assert.Contains("RPTA: ann / pw1\nRPTB: ben / pw2", text);
         }
     }
 }
