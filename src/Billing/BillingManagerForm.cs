@@ -109,18 +109,18 @@ namespace Billing
             xlWorkSheetToExport.Cells[1, 3] = "Medicaid";
             xlWorkSheetToExport.Cells[1, 4] = "ProviderId";
             xlWorkSheetToExport.Cells[1, 5] = "ProcedureCode";
-            xlWorkSheetToExport.Cells[1, 6] = "Modifier";
+            xlWorkSheetToExport.Cells[1, 6] = "ICD10";
             xlWorkSheetToExport.Cells[1, 7] = "Count";
             xlWorkSheetToExport.Cells[1, 8] = "Units";
             xlWorkSheetToExport.Cells[1, 9] = "To Bill";
             xlWorkSheetToExport.Cells[1, 10] = "Paid";
             xlWorkSheetToExport.Cells[1, 11] = "Programs";
             xlWorkSheetToExport.Cells[1, 12] = "Last Lock-In Provider";
-            xlWorkSheetToExport.Cells[1, 13] = "PA Number/Date";
-            xlWorkSheetToExport.Cells[1, 14] = "PA Codes";
-            xlWorkSheetToExport.Cells[1, 15] = "PA Provider Name";
-            xlWorkSheetToExport.Cells[1, 16] = "No PA";
-            xlWorkSheetToExport.Cells[1, 17] = "ICD10";
+            xlWorkSheetToExport.Cells[1, 13] = "PA Reference";
+            xlWorkSheetToExport.Cells[1, 14] = "PA Member Name";
+            xlWorkSheetToExport.Cells[1, 15] = "PA Phone";
+            xlWorkSheetToExport.Cells[1, 16] = "PA Dates";
+            xlWorkSheetToExport.Cells[1, 17] = "ICD10 Text";
             for (int i = 0; i < list.Count; i++)
             {
                 for (int j = 0; j < list[i].Count; j++)
@@ -191,9 +191,8 @@ namespace Billing
                     int index = 1;
                     foreach (string fileName in openFile.FileNames)
                     {
-                        // The extension check is case-sensitive, so a file ending in ".PDF" is
-                        // skipped.
-                        if (!fileName.EndsWith(".pdf"))
+                        // The extension check ignores case, so a file ending in ".PDF" is read too.
+                        if (!fileName.EndsWith(".pdf", StringComparison.OrdinalIgnoreCase))
                             continue;
                         var lines = new List<string>(); 
 
@@ -273,10 +272,9 @@ namespace Billing
                         eligibility.set("middle", client.MiddleName);
                         eligibility.set("city", client.City);
                         eligibility.set("state", client.State);
-                        // The ZIP is split after its fifth character into the 5+4 form, e.g.
-                        // "123456789" becomes "12345-6789"; a ZIP shorter than five characters
-                        // throws here.
-                        eligibility.set("zip", client.Zip.Substring(0, 5) + "-" + client.Zip.Substring(5));
+                        // A ZIP longer than five characters is split after its fifth into the 5+4
+                        // form, e.g. "123456789" becomes "12345-6789"; a shorter one is kept.
+                        eligibility.set("zip", client.Zip.Length > 5 ? client.Zip.Substring(0, 5) + "-" + client.Zip.Substring(5) : client.Zip);
 
                         eligibility.set("dob", new DTime(client.Birthday));
                         eligibility.set("member", client.Medicaid);
@@ -323,7 +321,7 @@ namespace Billing
                     MedicaidEligibility.Load(CMN.Adapt.Open);
                     MedicaidEligibility.LockIn.Load(CMN.Adapt.Open);
                     // All eligibility updates and lock-in saves share one transaction, which is
-                    // committed only when every step succeeded.
+                    // committed only when every step succeeded, else rolled back and the error shown.
                     var trans = sql.database.BeginTransaction(CMN.Adapt.Open);
                     foreach (var elig in eligibilities)
                     {
@@ -367,8 +365,12 @@ namespace Billing
                         }
                     if (success)
                         trans.Commit();
+                    else
+                        trans.Rollback();
+                    trans.Dispose();
 
                     prg.Stop();
+                    if (!success) Report(error, file.Key);
                 }
             }
         }
@@ -378,6 +380,7 @@ namespace Billing
             var error = "";
             // This removes every row from the tasks table with no filter and no confirmation.
             bool resul = httpconn_.Execute("delete from billing__tasks", null, ref error);
+            if (!resul) MessageBox.Show(error);
         }
         private void showPasswordsToolStripMenuItem_Click(object sender, EventArgs e)
         {

@@ -41,7 +41,7 @@ namespace Billing
       // point: 5 becomes "5.00", then "05.00".
       if (!amounts.Contains(".")) amounts += ".00";
       while (amounts.IndexOf('.') < 2) amounts = @"0" + amounts;
-      while (amounts.IndexOf('.') > amounts.Length-2) amounts = amounts + @"0";
+      while (amounts.IndexOf('.') > amounts.Length-3) amounts = amounts + @"0";
       // Only 1 and 2 are mapped; any other value keeps the default "U".
       if (sex == 1) 
       {

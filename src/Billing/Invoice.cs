@@ -73,6 +73,7 @@ namespace Billing
                         continue;
 
                     double toPay = Amount - PaidAmount;
+                    if (toPay <= 0) return;
                     // A payment that fits is used entirely, e.g. 30 free against 50 due takes all
                     // 30 and leaves 20 due.
                     if (sp.FreeAmount <= toPay)
@@ -271,7 +272,7 @@ namespace Billing
                     plannedInvoices = DTime.Today;
                     // Next Wednesday from today, or today when it is Wednesday; a Sunday gives 3
                     // days ahead.
-                    plannedInvoices = new DTime(plannedInvoices.Date.AddDays((3 - (int)plannedInvoices.Date.DayOfWeek) % 7));
+                    plannedInvoices = new DTime(plannedInvoices.Date.AddDays((10 - (int)plannedInvoices.Date.DayOfWeek) % 7));
                 }
 
                 // Add artificial paiment days and "allocate" overflow between

@@ -263,9 +263,9 @@ namespace Billing
                 
                 if (row >=rowMax) row = 0;
             }
-            // Each payments cell spans six rows, so it runs down beside the provider rows that
-            // follow its header.
-            foreach (Text txt in rowspanners) txt.RowSpan = 6;
+            // Each payments cell spans its header row and one row per provider, so it runs down
+            // beside the provider rows that follow its header.
+            foreach (Text txt in rowspanners) txt.RowSpan = ServiceProvider.DBList.Count + 1;
             // Index of the last detail page. Full borders are applied from here on, which covers
             // that page and the per-remittance summary pages.
             int detialpagenum = Pages.Count - 1;

@@ -90,7 +90,7 @@ namespace Billing {
           var k = new EventKey() { Date = date, Provider = providerKeys.First(), Medicaid = medicaidKeys.First() };
           if (ContainsKey(k)) lines.Add(k, this[k]);
         } else {
-          var keys = medicaidKeys.SelectMany(m => providerKeys.Select(p => new EventKey { Date = date, Provider = p, Medicaid = m })).ToList();
+          var keys = Keys.Where(k => k.Date == date && (medicaidKeys == null || medicaidKeys.Contains(k.Medicaid)) && (providerKeys == null || providerKeys.Contains(k.Provider))).ToList();
           keys.ForEach(k => {
             if (this.ContainsKey(k)) lines.Add(k, this[k]);
           });
@@ -118,7 +118,7 @@ namespace Billing {
       var lines = cache.Get(date, provider, medicaid);
       foreach (var kvp in recentCache.Get(date, provider, medicaid)) {
         if (!lines.ContainsKey(kvp.Key)) lines[kvp.Key] = new List<Claiming.RALine>();
-        lines[kvp.Key].AddRange(kvp.Value);
+        lines[kvp.Key] = lines[kvp.Key].Concat(kvp.Value).ToList();
       }
       return lines;
     }
@@ -129,8 +129,8 @@ namespace Billing {
       cache.Reset();
     }
     public static void Validate(IDbConnection conn, DateTime from, DateTime to, int step = 30) {
-      cache.Load(conn, from, to, 30);
-      recentCache.Load(conn, from, to, 30);
+      cache.Load(conn, from, to, step);
+      recentCache.Load(conn, from, to, step);
     }
     public static List<EventKey> AllKeys(DateTime from, DateTime to, string provider, string medicaid) {
       var keys = cache.AllKeys.Union(recentCache.AllKeys).Where(r => (r.Date >= from && r.Date <= to)).ToList();

@@ -76,7 +76,9 @@ namespace Billing
         {
             // A value ending in 0 is a group filter and matches any state in the same tens group,
             // e.g. ToBilling (40) matches NeverBilled (41) and Rebill (42). Any other value
-            // matches only itself, e.g. Rebill (42) does not match ToBilling (40).
+            // matches only itself, e.g. Rebill (42) does not match ToBilling (40). All matches
+            // every state.
+            if (filterType == Types.All) return true;
             int f_supercls = ((int)filterType) / 10;
             int f_actual = (int)(filterType);
             int this_supercls = (int)(Type) / 10;

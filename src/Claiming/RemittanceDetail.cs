@@ -63,7 +63,7 @@ namespace Claiming
 
         public DateTime? ServiceDate
         {
-            get { return getDate("servicedate").Value; }
+            get { return getDate("servicedate")?.Value; }
             // A null date is stored as null rather than wrapped in DTime, so the absence of a date
             // is kept.
             set { set("servicedate", value.HasValue ? new DTime(value.Value) : null); }

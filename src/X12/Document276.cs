@@ -25,8 +25,7 @@ namespace X12
 
 			seg.Add(ReceiverName.Create(receiver_.Name, receiver_.TradingPartnerID));
 
-			// The HL counter keeps going across every transaction in the interchange and is only
-			// reset in Create, so the second entry's billing HL is 3, not 1.
+			// The HL counter restarts in each transaction set, so every set's billing HL is 1.
 			seg.Add(new Segment<BillingHierarchial>(1, (++(hlcounter)).ToString()));
 			seg.Add(PRV.Create("BI", "PXC", provider_.TaxonomyCode));
 			seg.Add(BillingProvider.Create(provider_.Name, provider_.NPI));
@@ -92,6 +91,7 @@ namespace X12
 				set.Header.Set(1, "276", 2, cid, 3, "005010X222A1");
 
 				set.Entry.Add(new Segment<BHT>(3, cid, 4, DateTime.Now, 5, DateTime.Now));
+				hlcounter = 0;
 				set.Entry.AddRange(CreateEntry(cust, eligibility, task));
 
 				// The trailer count is taken after every header, BHT and entry segment has been

@@ -73,6 +73,11 @@ namespace Billing.Tests
             RACache.Reset();
             RACache.Validate(Adapt.Open, day, day);
             Assert.Equal(15, RACache.Get(key).Sum(l => l.Paid));
+
+            // The day's lines of every provider, read twice, leave both caches as they were.
+            Assert.Equal(new ulong[] { 71, 71, 72 }, RACache.Get(day, "", "GRD1")[key].Select(l => l.ICN));
+            Assert.Equal(3, RACache.Get(day, "", "GRD1")[key].Count);
+            Assert.Equal(15, RACache.Get(key).Sum(l => l.Paid));
         }
     }
 

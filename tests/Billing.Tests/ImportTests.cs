@@ -74,6 +74,8 @@ namespace Billing.Tests
             var paid = RACache.Get(new EventKey { Date = new DateTime(2015, 8, 3), Provider = "IMPPROV01", Medicaid = "IMP0001A" }).Single();
             var denied = RACache.Get(new EventKey { Date = new DateTime(2015, 8, 4), Provider = "IMPPROV01", Medicaid = "IMP0002B" }).Single();
             Assert.Equal(new object[] { 80f, "45,N130", 0f, "29" }, new object[] { paid.Paid, paid.EOB, denied.Paid, denied.EOB });
+            // A detail line without a service date reads as none.
+            Assert.Null(new Claiming.RemittanceDetail { ServiceDate = null }.ServiceDate);
         }
 
         [Fact]
@@ -113,7 +115,7 @@ namespace Billing.Tests
                 var lockin = client.LockIns.FirstOrDefault();
                 var e = new MedicaidEligibility();
                 e.set("address1", client.Address);
-                e.set("zip", client.Zip.Substring(0, 5) + "-" + client.Zip.Substring(5));
+                e.set("zip", client.Zip.Length > 5 ? client.Zip.Substring(0, 5) + "-" + client.Zip.Substring(5) : client.Zip);
                 e.set("dob", new DTime(client.Birthday));
                 e.set("member", client.Medicaid);
                 e.set("provider", lockin == null ? "" : lockin.Id);
@@ -145,7 +147,7 @@ namespace Billing.Tests
             Import271(Data("import-elig.271"));
             var eligibility = Eligibility();
             var lockIns = LockIns();
-            Assert.Equal(new[] { "IMP0001A|2015-09-01|12 ELM ST|62701-0001|1950-03-15|1555555555|MEDICAID FULL", "IMP0002B|2015-09-01||62702-|1962-11-07||" },
+            Assert.Equal(new[] { "IMP0001A|2015-09-01|12 ELM ST|62701-0001|1950-03-15|1555555555|MEDICAID FULL", "IMP0002B|2015-09-01||62702|1962-11-07||" },
                 eligibility.Select(r => r.Substring(r.IndexOf('|') + 1)));
             Assert.Equal("IMP0001A|SOURC - SOURCE|1555555555|BROWN, ALAN|5555551234|2015-02-01|2015-09-30", lockIns.Single().Substring(lockIns.Single().IndexOf('|') + 1));
 

@@ -73,6 +73,8 @@ namespace Billing.Tests
                 var grid = (DataGridView)window.Controls[0];
                 Assert.Equal(17, grid.ColumnCount);
                 Assert.Equal(3, grid.RowCount);
+                // Each header names its column's values: the ICD10 codes in F, the PA's reference, member, phone and dates in M to P.
+                Assert.Equal(new[] { "ICD10", "PA Reference", "PA Member Name", "PA Phone", "PA Dates", "ICD10 Text" }, new[] { 5, 12, 13, 14, 15, 16 }.Select(c => grid.Rows[0].Cells[c].Value));
                 Assert.Equal(new[] { " 1 ", " SMITH, ANNA ", " RPT1 ", " RPTA ", " S5102 ", "  ", " 2 ", " 2 ", " $100.9 ", " $50.45 " }, grid.Rows[1].Cells.Cast<DataGridViewCell>().Take(10).Select(c => c.Value));
                 Assert.Equal(" Lock-In Clinic ", grid.Rows[1].Cells[11].Value);
                 Assert.Equal("  ", grid.Rows[2].Cells[11].Value);
