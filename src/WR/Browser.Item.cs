@@ -559,7 +559,7 @@ namespace WR
                         if (str[p] != ' ') attr.Oper += str[p];
                         ++p;
                     }
-                    if (str[p] == '\'' || str[p] == '"')
+                    if (p < str.Length && (str[p] == '\'' || str[p] == '"'))
                     {
                         // A quoted value may contain commas and spaces. With no closing quote, the
                         // remaining filters of this search are dropped, but the search is still

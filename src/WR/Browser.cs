@@ -218,6 +218,7 @@ namespace WR
         public void Start()
         {
             abort_ = false;
+            logTimer.Tick -= new EventHandler(logTimer_Tick);
             logTimer.Tick += new EventHandler(logTimer_Tick);
             logTimer.Interval = 1000;
             logTimer.Start();

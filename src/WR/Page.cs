@@ -77,7 +77,8 @@ namespace WR
 		}
 		/// <summary>
 		/// Runs searches in order. Each one starts from the whole document, from an item set
-		/// earlier in this call, or from a stored item. It fails on the first empty result.
+		/// earlier in this call, or from a stored item. It fails on the first empty result, or
+		/// where that item is neither.
 		/// </summary>
 		public bool Check(List<Search> search)
 		{
@@ -89,6 +90,7 @@ namespace WR
 				// Items found earlier in this call take priority over the stored ones, because
 				// stored items are updated only after every search succeeds.
 				getas = srch.GetAs == "" ? Doc : (items.ContainsKey(srch.GetAs) ? items[srch.GetAs] : Get(srch.GetAs));
+				if(getas == null) return false;
 				item = getas.search(srch);
 				if( item.Length == 0) 
 				{

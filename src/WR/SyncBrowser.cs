@@ -43,7 +43,7 @@ namespace WR
 
 		public void Log(string txt)
 		{
-			logs.Add(txt);
+			lock(logs) logs.Add(txt);
 		}
 		public void Log(string[] txt)
 		{
@@ -85,8 +85,8 @@ namespace WR
 		}
 		public object Do(Page.ICustomAction act, string check)
 		{
-			customaction = act;
 			action_check = check;
+			customaction = act;
 			while(customaction != null) Application.DoEvents();
 			return customaction_result;
 		}
@@ -195,7 +195,7 @@ namespace WR
 			{
 				// Newest entries go to the top. Logs are buffered because Log may be called from
 				// the script thread, while the ListBox is only touched here.
-				while(logs.Count > 0) 
+				lock(logs) while(logs.Count > 0) 
 				{
 					LogBox.Items.Insert(0,logs[0]);
 					logs.RemoveAt(0);
@@ -203,27 +203,34 @@ namespace WR
 			}
 			ResetTitle();
 			string err;
-			if(customaction != null)
+			try
 			{
-				// With a check set, the action is repeated until the check passes, and the script
-				// stays blocked until then.
-				while(true)
+				if(customaction != null)
 				{
+					// With a check set, the action is repeated on the next ticks, once the page has
+					// settled, until the check passes, and the script stays blocked until then.
 					Log(customaction.Header);
 					err = "";
 					customaction_result = page.DoCustomAction(customaction,web_,ref err);
 					Log("result: "+(customaction_result==null? "null" : customaction_result.ToString()));
-					if(action_check == null || page.Check(Search.FromString(action_check))) break;
+					if(action_check != null && !page.Check(Search.FromString(action_check))) { doingtimer_ = false; return; }
+					// Clearing the slot last releases the waiting script only after the result is
+					// stored.
+					customaction = null;
+					action_check = null;
 				}
-				// Clearing the slot last releases the waiting script only after the result is
-				// stored.
-				customaction = null;
-				action_check = null;
+				if(customfunction != null)
+				{
+					customfunction_result = page.DoCustomFunction(customfunction,web_);
+					customfunction = null;
+				}
 			}
-			if(customfunction != null)
+			catch(Exception e)
 			{
-				customfunction_result = page.DoCustomFunction(customfunction,web_);
-				customfunction = null;
+				// A failed action or function releases the waiting script with a null result.
+				Log(e.Message);
+				customaction_result = customfunction_result = null;
+				customaction = null; action_check = null; customfunction = null;
 			}
 			doingtimer_ = false;
 		}

@@ -130,6 +130,7 @@ namespace Billing.Tests
             Assert.True(rebill.Contains(ServiceLineStatus.Types.Rebill));
             Assert.False(rebill.Contains(ServiceLineStatus.Types.NeverBilled));
             Assert.False(new ServiceLineStatus(ServiceLineStatus.Types.ToBilling).Contains(ServiceLineStatus.Types.Rebill));
+            Assert.True(rebill.Contains(ServiceLineStatus.Types.All));
             Assert.Equal("Available for Billing - Rebill", ServiceLineStatus.GetTitle(ServiceLineStatus.Types.Rebill));
             Assert.Equal("Denied", ServiceLineStatus.GetTitle(ServiceLineStatus.Types.Denied));
         }
@@ -153,6 +154,8 @@ namespace Billing.Tests
             Assert.Equal(new[] { "name=u, v", "type!=text" }, list[0].Attributes.Select(a => a.Type + a.Oper + a.Value));
             Assert.Equal("id*=x", list[1].Attributes.Select(a => a.Type + a.Oper + a.Value).Single());
             Assert.Empty(WR.Search.FromString("<a>; input b"));
+            // A last filter with an operator and no value searches for an empty value.
+            Assert.Equal("name=", WR.Search.FromString("<input name=>").Single().Attributes.Select(a => a.Type + a.Oper + a.Value).Single());
         }
 
         [Fact]
@@ -175,13 +178,13 @@ namespace Billing.Tests
             {
                 window.Show();
                 var log = (System.Windows.Forms.TextBox)window.Controls.Find("teLog", true)[0];
-                window.Controls.Find("teCmd", true)[0].Text = "check: <input name=USERNAME> U\r\nno colon here\r\ndo: value: U demo";
+                window.Controls.Find("teCmd", true)[0].Text = "check: <input name=USERNAME> U\r\nno colon here\r\ncheck: X<input> Y\r\ndo: value: U demo";
                 ((System.Windows.Forms.Button)window.Controls.Find("button3", true)[0]).PerformClick();
                 // The window's timer hands the robot's log to the text box once a second.
                 for (var until = DateTime.Now.AddSeconds(5); log.Text == "" && DateTime.Now < until; System.Threading.Thread.Sleep(50))
                     System.Windows.Forms.Application.DoEvents();
-                // Under Mono the browser holds no page, so the check finds nothing.
-                Assert.Equal("\r\ncheck <input name=USERNAME> U\r\nnone\r\ndo: value: U demo\r\ndone", log.Text);
+                // Under Mono the browser holds no page, so the check finds nothing; nor does one that starts from an item never stored.
+                Assert.Equal("\r\ncheck <input name=USERNAME> U\r\nnone\r\ncheck X<input> Y\r\nnone\r\ndo: value: U demo\r\ndone", log.Text);
                 ((System.Windows.Forms.Button)window.Controls.Find("button2", true)[0]).PerformClick();
                 Assert.Equal("", log.Text);
             }
