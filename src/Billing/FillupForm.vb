@@ -75,11 +75,11 @@ Public Class FillupForm
             Try
                 ' The per-customer transaction number is that customer's highest CustTransNum plus
                 ' one. For example, existing numbers 1, 2 and 5 give 6. A customer with no
-                ' transactions makes Max throw "Sequence contains no elements", which starts the
-                ' count at 1.
+                ' transactions makes Max throw InvalidOperationException ("Sequence contains no
+                ' elements"), which starts the count at 1.
                 CTS = (From inp In TransactionsTable Where inp.Field(Of UInt32)("CustomerID") = CurCust("ID") Select inp.Field(Of UInt32)("CustTransNum")).Max() + 1
             Catch ex As Exception
-                If ex.Message.Contains("Sequence contains no elements") Then CTS = 1
+                If TypeOf ex Is InvalidOperationException Then CTS = 1
             End Try
 
             ' Rows.Add fills the columns by position, so these arguments must keep the
@@ -434,9 +434,9 @@ Public Class FillupForm
     Private Sub Multiple_TextBox_Leave(sender As Object, e As EventArgs) Handles RegularText.Leave, KDText.Leave, OddRateTextBox.Leave, ReplaceRegularText.Leave, ReplaceKDText.Leave, JalkeInwardText.Leave, JalkeRemainingText.Leave, SmallQtyFanTextBox.Leave, LargeQtyFanTextBox.Leave, AltoQtyFanTextBox.Leave, BajajQtyFanTextBox.Leave, RepSmallFanQtyTextBox.Leave, RepLargeFanQtyTextBox.Leave, RepAltoQtyFanTextBox.Leave, RepBajajQtyFanTextBox.Leave, JalkeInwardFanTextBox.Leave, JalkeRemainFanTextBox.Leave, AdditionalBillTextBox.Leave, CurrentReceitTextBox.Leave, CurrentBillTextBox.Leave, OddQtyTextBox.Leave, ReplaceOddQtyTextBox.Leave
         Dim TemTB As TextBox = sender
 
-        ' An emptied box becomes "0" so that the CInt and CSng conversions below can parse every
-        ' field.
-        If TemTB.Text.Trim.Length = 0 Then TemTB.Text = CStr(0)
+        ' An emptied box, or one whose text is not a number (such as "1.2.3"), becomes "0" so that
+        ' the CInt and CSng conversions below can parse every field.
+        If TemTB.Text.Trim.Length = 0 OrElse Not IsNumeric(TemTB.Text) Then TemTB.Text = CStr(0)
 
         FetchCustomer(CurCust)
 
@@ -464,8 +464,9 @@ Public Class FillupForm
         If (sender.name = "AdditionalBillTextBox") Then
             If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 And Asc(e.KeyChar) <> 45 Then e.Handled = True
         End If
-        ' Digits, Backspace and "." (code 46) are accepted, so these fields take decimal amounts.
-        If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 Then e.Handled = True
+        ' Digits, Backspace and "." (code 46) are accepted, so these fields take decimal amounts. The
+        ' additional bill also takes "-" (code 45), for a negative adjustment.
+        If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 And Not (sender.name = "AdditionalBillTextBox" And Asc(e.KeyChar) = 45) Then e.Handled = True
     End Sub
     Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         If CheckBox2.Checked = True Then
@@ -489,8 +490,8 @@ Public Class FillupForm
 
         Else
             Call TransCriticalColumnVisiblity(False)
-            DataGridView1.ReadOnly = False
-            DataGridView2.ReadOnly = False
+            DataGridView1.ReadOnly = True
+            DataGridView2.ReadOnly = True
             For StartIndex As Integer = 0 To 3 Step 1
                 DataGridView1.Columns(StartIndex).ReadOnly = True
                 DataGridView2.Columns(StartIndex).ReadOnly = True
@@ -567,14 +568,14 @@ Public Class FillupForm
 
         DataGridView1.DataSource.RowFilter = FoundTransaction : DataGridView1.DataSource.Sort = ""
         DataGridView2.DataSource.RowFilter = FoundTransaction : DataGridView2.DataSource.Sort = ""
-        ' This sets the customer ID from the first row of the table's default view, not from the
-        ' filtered search result.
-        CustIDTextBox.Text = TransactionsTable.DefaultView(0)("CustomerID")
+        ' The customer ID comes from the first transaction found. IDChangeEvent is cleared first so
+        ' that the ID change does not refilter the grids, and no match throws into the Catch below.
         IDChangeEvent = False
         Try
+            CustIDTextBox.Text = CType(DataGridView1.DataSource, DataView)(0)("CustomerID")
             If TabControl1.SelectedIndex = 0 Then DataGridView1.BringToFront() Else DataGridView2.BringToFront()
 
-            If TransactionsTable.DefaultView.Count = 0 Then
+            If CType(DataGridView1.DataSource, DataView).Count = 0 Then
                 NameCombo.Text = ""
                 CityCombo.Text = ""
             End If
@@ -616,9 +617,9 @@ Public Class FillupForm
     Private Sub DataGridView1_MouseClick(DGV As DataGridView, e As MouseEventArgs) _
         Handles DataGridView1.MouseClick, DataGridView2.MouseClick
 
-        ' Transfer is offered only for a right-click on column 0 (UniqueID), and only while
-        ' "Unlock All Options" is checked.
-        If ((e.Button = MouseButtons.Right) And (DGV.HitTest(e.X, e.Y).ColumnIndex = 0) And (CheckBox2.Checked = True)) Then
+        ' Transfer is offered only for a right-click on a column 0 (UniqueID) cell, not its header
+        ' (row -1), and only while "Unlock All Options" is checked.
+        If ((e.Button = MouseButtons.Right) And (DGV.HitTest(e.X, e.Y).ColumnIndex = 0) And (DGV.HitTest(e.X, e.Y).RowIndex >= 0) And (CheckBox2.Checked = True)) Then
             RightClickRowIndex = DGV.HitTest(e.X, e.Y).RowIndex
             RightClickColIndex = DGV.HitTest(e.X, e.Y).ColumnIndex
 

@@ -53,8 +53,10 @@ Public Class Master
 
         MasterPasswordInitial = PasswordInputBoxForm.PasswordInputBox("Enter Current Password", "Change Master Password", True)
 
-        If MasterPasswordInitial.GetHashCode = My.Settings.MasterPassword.GetHashCode Then
+        If String.Equals(MasterPasswordInitial, My.Settings.MasterPassword) Then
             MasterPasswordNew = PasswordInputBoxForm.PasswordInputBox("Enter New Password", "Change Master Password", True)
+            ' Cancel returns "", which leaves the password as it was.
+            If MasterPasswordNew = "" Then Exit Sub
             My.Settings.MasterPassword = MasterPasswordNew
             My.Settings.Save()
             MsgBox("Password Changed Successfully")
@@ -69,8 +71,10 @@ Public Class Master
 
         MasterPasswordInitial = PasswordInputBoxForm.PasswordInputBox("Enter Current Password", "Change Login Password", True)
 
-        If MasterPasswordInitial.GetHashCode = My.Settings.LoginPassword.GetHashCode Then
+        If String.Equals(MasterPasswordInitial, My.Settings.LoginPassword) Then
             MasterPasswordNew = PasswordInputBoxForm.PasswordInputBox("Enter New Password", "Change Login Password", True)
+            ' Cancel returns "", which leaves the password as it was.
+            If MasterPasswordNew = "" Then Exit Sub
             My.Settings.LoginPassword = MasterPasswordNew
             My.Settings.Save()
             MsgBox("Password Changed Successfully")

@@ -41,9 +41,10 @@ Module Module1
     End Function
 
     Public Function Last_UniqueId(ByRef TT As DataTable) As String
-        ' An empty table returns "", which Generate_UniqueId turns into "AA01".
+        ' An empty table returns "", which Generate_UniqueId turns into "AA01". IDs are ordered by
+        ' their letters, then by length, so "AA100" comes after "AA99".
         If TT.Rows.Count > 0 Then
-            Return TT.AsEnumerable.OrderBy(Function(inp) inp.Field(Of String)("UniqueID")).Last.Item("UniqueID")
+            Return TT.AsEnumerable.OrderBy(Function(inp) Left(inp.Field(Of String)("UniqueID"), 2)).ThenBy(Function(inp) Len(inp.Field(Of String)("UniqueID"))).ThenBy(Function(inp) inp.Field(Of String)("UniqueID")).Last.Item("UniqueID")
         Else
             Return ""
         End If
@@ -140,7 +141,7 @@ Module Module1
             ' customer has none. Customer totals are not recomputed here.
             ValueAfterHighest = (From row As DataRow In TransactionsTable Where row.Field(Of UInteger)("CustomerID") = CustNum).Max(Function(inp) inp.Field(Of UInteger)("CustTransNum")) + 1
         Catch ex As Exception
-            If ex.Message.Contains("Sequence contains no elements") Then
+            If TypeOf ex Is InvalidOperationException Then
                 ValueAfterHighest = 1
             End If
         End Try

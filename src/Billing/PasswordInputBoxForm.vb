@@ -19,6 +19,7 @@ Module PasswordInputBoxForm
     Public Function PasswordInputBox(Description As String, ByVal Title As String, Optional ByVal AlertIfEmpty As Boolean = True) As String
 
         stAlertIfEmpty = AlertIfEmpty
+        PassTry = False
 
         PasswordInputForm = New Form
         InputTextBox = New TextBox
@@ -89,8 +90,11 @@ Module PasswordInputBoxForm
         ' Blocks until Close is called. The text box is read only after that, so Cancel must clear
         ' it before closing.
         PasswordInputForm.ShowDialog()
-        ' Will return value from the InputTextBox
-        Return InputTextBox.Text
+        ' Will return value from the InputTextBox. A form shown with ShowDialog is not disposed by
+        ' Close, so it is disposed here once the text is read.
+        Dim Pass As String = InputTextBox.Text
+        PasswordInputForm.Dispose()
+        Return Pass
 
     End Function
 

@@ -234,7 +234,8 @@ Public Class Stats
             TextBox1.Text = 1
         End If
         If FormLoaded Then
-            Dim DR As DataRow = SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
+            ' The grid is rebuilt for the view shown: all customers, or the chosen one.
+            Dim DR As DataRow = If(AllTransCheckBox.Checked, AllSalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text)), SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text)))
         End If
     End Sub
 

@@ -25,6 +25,19 @@ Public Class WorkshopTests
         TransactionsTable.Rows.Add(UnqID, CustID, Num, Stamp, 50, 80, 0, RegularQty, 0, 0, 0, 0, 0, 0, Nothing, 30, 0, 0, 0, 0, 0, 0, 0, 0, 0, Nothing, 0, Nothing, Receit, "")
     End Sub
 
+    ' Saves the tables and shows the main window on them, as the program's start does.
+    Private Shared Function StartFillupForm() As FillupForm
+        WriteCustomerData(CustomerTable) : WriteTransactionsData(TransactionsTable)
+        Dim F As New FillupForm
+        F.Show() : Application.DoEvents()
+        Return F
+    End Function
+
+    ' Runs a form's private event handler, as its event would.
+    Private Shared Sub Raise(Target As Object, Handler As String, ParamArray Args() As Object)
+        Target.GetType().GetMethod(Handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, Args)
+    End Sub
+
     <Fact>
     Public Sub Start_CreatesMissingFilesAndKeepsExistingOnes()
         Assert.True(File.Exists("CustomerData.xml") And File.Exists("TransactionsData.xml") And File.Exists("FanTransactionsData.xml"))
@@ -86,6 +99,64 @@ Public Class WorkshopTests
     End Sub
 
     <Fact>
+    Public Sub Search_ShowsTheFoundJobsCustomerAndOnlyTheFoundJobs()
+        AddCustomer(1, "Ravi", "Pune") : AddCustomer(2, "Anil", "Nasik")
+        AddJob("AA01", 1, 1, Now, 1, 0) : AddJob("AA02", 2, 1, Now, 1, 0) : AddJob("AB01", 2, 2, Now, 1, 0)
+        Using F As FillupForm = StartFillupForm()
+            F.UniqueIDRadioButton.Checked = True
+            F.SearchUniqueIDTextBox.Text = "AB"
+            Assert.Equal("2", F.CustIDTextBox.Text)
+            Assert.Equal(1, CType(F.DataGridView1.DataSource, DataView).Count)
+            ' With no jobs at all, a search clears the combos.
+            TransactionsTable.Clear()
+            F.SearchUniqueIDTextBox.Text = "A"
+            Assert.Equal("", F.NameCombo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Unlock_NeedsTheLoginPassword()
+        AddCustomer(1, "Ravi", "Pune") : AddJob("AA01", 1, 1, Now, 1, 0)
+        Dim Answers As New Queue(Of String)
+        ' A timer types the next answer into the password box and closes each message box.
+        Dim T As New Timer With {.Interval = 200}
+        AddHandler T.Tick, Sub()
+                               Dim D As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                               If TypeOf D Is FillupForm OrElse TypeOf D Is Master Then Return
+                               If D.Text.StartsWith("Login ") Then
+                                   D.Controls.OfType(Of TextBox)().First().Text = Answers.Dequeue()
+                                   D.AcceptButton.PerformClick()
+                               Else
+                                   D.Close()
+                               End If
+                           End Sub
+        Try
+            Using F As FillupForm = StartFillupForm()
+                Assert.True(F.DataGridView1.ReadOnly And F.DataGridView2.ReadOnly)
+                T.Start()
+                Answers.Enqueue("wrong") : F.CheckBox2.Checked = True
+                Assert.False(F.CheckBox2.Checked)
+                Answers.Enqueue(My.Settings.LoginPassword) : F.CheckBox2.Checked = True
+                Assert.False(F.DataGridView1.ReadOnly)
+                ' A right-click on the UniqueID column header, which is no job.
+                Raise(F, "DataGridView1_MouseClick", F.DataGridView1, New MouseEventArgs(MouseButtons.Right, 1, F.DataGridView1.RowHeadersWidth + 5, 5, 0))
+            End Using
+        Finally
+            T.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job_FieldThatIsNoNumberBecomesZero()
+        AddCustomer(1, "Ravi", "Pune")
+        Using F As FillupForm = StartFillupForm()
+            F.AdditionalBillTextBox.Text = "1.2.3"
+            Raise(F, "Multiple_TextBox_Leave", F.AdditionalBillTextBox, EventArgs.Empty)
+            Assert.Equal("0", F.AdditionalBillTextBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Transfer_NumbersTheJobAfterTheNewCustomersHighest()
         AddJob("AA01", 1, 1, Now, 1, 0)
         AddJob("AA02", 2, 3, Now, 1, 0)
@@ -113,6 +184,19 @@ Public Class WorkshopTests
     End Sub
 
     <Fact>
+    Public Sub Stats_AllCustomersStayWhenTheYearsChange()
+        AddCustomer(1, "Ravi", "Pune") : AddCustomer(2, "Anil", "Nasik")
+        AddJob("AA01", 1, 1, Now, 2, 0) : AddJob("AA02", 2, 1, Now, 9, 0)
+        Using S As New Stats
+            S.Show() : Application.DoEvents()
+            S.AllTransCheckBox.Checked = True
+            S.TextBox1.Text = "2"
+            Raise(S, "TextBox1_Leave", S.TextBox1, EventArgs.Empty)
+            Assert.Equal(11, S.DataGridView1.Rows(0).Cells(1).Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Reset_SetsTheBoxesToZero()
         Dim Boxes As New List(Of TextBox) From {New TextBox With {.Text = "7"}, New TextBox With {.Text = ""}}
         ResetToZero(Boxes)
@@ -124,6 +208,8 @@ Public Class WorkshopTests
         Assert.Equal("AA01", Generate_UniqueId(Last_UniqueId(TransactionsTable)))
         Assert.Equal("AA01", Generate_UniqueId("123"))
         Assert.Equal("BA01", Generate_UniqueId("AZ100"))
+        AddJob("AA99", 1, 1, Now, 1, 0) : AddJob("AA100", 1, 2, Now, 1, 0)
+        Assert.Equal("AB01", Generate_UniqueId(Last_UniqueId(TransactionsTable)))
         ' ZZ100 shows a message box; a timer closes it.
         Dim T As New Timer With {.Interval = 300}
         AddHandler T.Tick, Sub() If Application.OpenForms.Count > 0 Then Application.OpenForms(Application.OpenForms.Count - 1).Close()
@@ -143,7 +229,11 @@ Public Class WorkshopTests
                                Dim F As Form = Application.OpenForms(Application.OpenForms.Count - 1)
                                If TypeOf F Is Master Then Return
                                If F.Text.StartsWith("Change ") Then
-                                   F.Controls.OfType(Of TextBox)().First().Text = Answers.Dequeue()
+                                   ' Nothing stands for Cancel; a box already answered waits to close.
+                                   If Answers.Count = 0 Then Return
+                                   Dim A As String = Answers.Dequeue()
+                                   If A Is Nothing Then F.CancelButton.PerformClick() : Return
+                                   F.Controls.OfType(Of TextBox)().First().Text = A
                                    F.AcceptButton.PerformClick()
                                Else
                                    F.Close()
@@ -160,6 +250,11 @@ Public Class WorkshopTests
                 Answers.Enqueue("clerk")
                 M.Button4.PerformClick()
                 Assert.Equal("clerk", My.Settings.LoginPassword)
+                ' Cancel at the new password keeps the old one.
+                Answers.Enqueue(OldMaster)
+                Answers.Enqueue(Nothing)
+                M.Button3.PerformClick()
+                Assert.Equal(OldMaster, My.Settings.MasterPassword)
             End Using
         Finally
             T.Dispose()
