@@ -461,12 +461,13 @@ Public Class FillupForm
         End If
     End Sub
     Private Sub Single_Input_TextBox(sender As Object, e As KeyPressEventArgs) Handles AdditionalBillTextBox.KeyPress, CurrentReceitTextBox.KeyPress, OddRateTextBox.KeyPress, CurrentBillTextBox.KeyPress
-        If (sender.name = "AdditionalBillTextBox") Then
-            If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 And Asc(e.KeyChar) <> 45 Then e.Handled = True
-        End If
         ' Digits, Backspace and "." (code 46) are accepted, so these fields take decimal amounts. The
         ' additional bill also takes "-" (code 45), for a negative adjustment.
-        If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 And Not (sender.name = "AdditionalBillTextBox" And Asc(e.KeyChar) = 45) Then e.Handled = True
+        If (sender.name = "AdditionalBillTextBox") Then
+            If (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 And Asc(e.KeyChar) <> 45 Then e.Handled = True
+        ElseIf (Asc(e.KeyChar) <= 47 Or Asc(e.KeyChar) >= 58) And Asc(e.KeyChar) <> 8 And Asc(e.KeyChar) <> 46 Then
+            e.Handled = True
+        End If
     End Sub
     Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         If CheckBox2.Checked = True Then

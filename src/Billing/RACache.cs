@@ -91,9 +91,7 @@ namespace Billing {
           if (ContainsKey(k)) lines.Add(k, this[k]);
         } else {
           var keys = Keys.Where(k => k.Date == date && (medicaidKeys == null || medicaidKeys.Contains(k.Medicaid)) && (providerKeys == null || providerKeys.Contains(k.Provider))).ToList();
-          keys.ForEach(k => {
-            if (this.ContainsKey(k)) lines.Add(k, this[k]);
-          });
+          keys.ForEach(k => lines.Add(k, this[k]));
         }
         return lines;
       }
