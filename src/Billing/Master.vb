@@ -66,16 +66,16 @@ Public Class Master
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
 
-        Dim MasterPasswordInitial As String
-        Dim MasterPasswordNew As String
+        Dim LoginPasswordInitial As String
+        Dim LoginPasswordNew As String
 
-        MasterPasswordInitial = PasswordInputBoxForm.PasswordInputBox("Enter Current Password", "Change Login Password", True)
+        LoginPasswordInitial = PasswordInputBoxForm.PasswordInputBox("Enter Current Password", "Change Login Password", True)
 
-        If String.Equals(MasterPasswordInitial, My.Settings.LoginPassword) Then
-            MasterPasswordNew = PasswordInputBoxForm.PasswordInputBox("Enter New Password", "Change Login Password", True)
+        If String.Equals(LoginPasswordInitial, My.Settings.LoginPassword) Then
+            LoginPasswordNew = PasswordInputBoxForm.PasswordInputBox("Enter New Password", "Change Login Password", True)
             ' Cancel returns "", which leaves the password as it was.
-            If MasterPasswordNew = "" Then Exit Sub
-            My.Settings.LoginPassword = MasterPasswordNew
+            If LoginPasswordNew = "" Then Exit Sub
+            My.Settings.LoginPassword = LoginPasswordNew
             My.Settings.Save()
             MsgBox("Password Changed Successfully")
         Else
@@ -97,8 +97,8 @@ Public Class Master
     End Sub
     Private Sub Master_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         CityCombo.Items.Clear()
-        Dim names() As String = (From inp In CustomerTable Select inp.Field(Of String)("City")).Distinct.ToArray
-        CityCombo.Items.AddRange(names)
+        Dim cities() As String = (From inp In CustomerTable Select inp.Field(Of String)("City")).Distinct.ToArray
+        CityCombo.Items.AddRange(cities)
         If CityCombo.Items.Count <> 0 Then
             CityCombo.SelectedIndex = 0
         End If
@@ -169,7 +169,7 @@ Public Class Master
 
     Private Sub Master_Deactivate(sender As Object, e As EventArgs) Handles Me.Deactivate
     End Sub
-    Private Sub ContactMaskedTextBox_MaskInputRejected(sender As Object, e As EventArgs) Handles ContactMaskedTextBox.Leave
+    Private Sub ContactMaskedTextBox_Leave(sender As Object, e As EventArgs) Handles ContactMaskedTextBox.Leave
         If ContactMaskedTextBox.Text.Replace(" ", "").Length <> 10 Then
             MsgBox("Input Contact number of 10 digits")
         End If

@@ -9,7 +9,7 @@ Module PasswordInputBoxForm
     Dim LabelDescription As Label
     Dim OKButton As Button
     Dim CancelButton As Button
-    Dim LeftPanel As Panel
+    Dim ButtonPanel As Panel
     Dim stAlertIfEmpty As Boolean
     Dim PassTry As Boolean
     ''' <summary>
@@ -26,16 +26,16 @@ Module PasswordInputBoxForm
         LabelDescription = New Label
         OKButton = New Button
         CancelButton = New Button
-        LeftPanel = New Panel
+        ButtonPanel = New Panel
 
         ' Add panel to put buttons in
-        LeftPanel.Parent = PasswordInputForm
-        LeftPanel.Dock = DockStyle.Right
-        LeftPanel.Width = 80
-        LeftPanel.TabIndex = 0 ' Set TabIndex to default, to override Form's TabStop = False
+        ButtonPanel.Parent = PasswordInputForm
+        ButtonPanel.Dock = DockStyle.Right
+        ButtonPanel.Width = 80
+        ButtonPanel.TabIndex = 0 ' Set TabIndex to default, to override Form's TabStop = False
 
         ' Add a button to the panel
-        OKButton.Parent = LeftPanel
+        OKButton.Parent = ButtonPanel
         OKButton.Text = "OK"
         OKButton.Top = 10
         OKButton.Visible = True
@@ -44,7 +44,7 @@ Module PasswordInputBoxForm
         AddHandler OKButton.Click, AddressOf OK_Click
 
         ' Add a button to the panel
-        CancelButton.Parent = LeftPanel
+        CancelButton.Parent = ButtonPanel
         CancelButton.Text = "Cancel"
         ' Places Cancel 5 pixels below OK.
         CancelButton.Top = OKButton.Bottom + 5
@@ -101,7 +101,7 @@ Module PasswordInputBoxForm
     Sub OK_Click(sender As Object, e As EventArgs)
 
         If InputTextBox.Text = "" And stAlertIfEmpty = True Then
-            Dim Str As String = MsgBox("Do not try if you dont know the password!!", MsgBoxStyle.Information, "Blank Password")
+            MsgBox("Do not try if you dont know the password!!", MsgBoxStyle.Information, "Blank Password")
             PassTry = True
             ' Leaving without Close keeps the dialog open for another try.
             Exit Sub
