@@ -29,13 +29,13 @@ Public Class FillupForm
 
         Dim Regular As Integer = CInt(RegularText.Text)
         Dim KD As Integer = CInt(KDText.Text)
-        Dim Odd As Integer = CInt(OddRateTextBox.Text)
+        Dim OddRate As Integer = CInt(OddRateTextBox.Text)
 
-        Dim RRegular As Integer = CInt(ReplaceRegularText.Text)
-        Dim RKD As Integer = CInt(ReplaceKDText.Text)
+        Dim RepRegular As Integer = CInt(ReplaceRegularText.Text)
+        Dim RepKD As Integer = CInt(ReplaceKDText.Text)
 
-        Dim JT As Integer = CInt(JalkeInwardText.Text)
-        Dim JR As Integer = CInt(JalkeRemainingText.Text)
+        Dim JalkeInward As Integer = CInt(JalkeInwardText.Text)
+        Dim JalkeRemaining As Integer = CInt(JalkeRemainingText.Text)
 
         Try
             For Each ItemTextBox As TextBox In TextboxList
@@ -69,7 +69,7 @@ Public Class FillupForm
             JalkeRemainingText.Text = CalculateJalke(CInt(RegularText.Text), CInt(KDText.Text), CInt(ReplaceRegularText.Text), CInt(ReplaceKDText.Text), CInt(JalkeInwardText.Text))
             JalkeRemainFanTextBox.Text = CalculateFanJalke(CInt(SmallQtyFanTextBox.Text), CInt(LargeQtyFanTextBox.Text), CInt(AltoQtyFanTextBox.Text), CInt(BajajQtyFanTextBox.Text), CInt(RepSmallFanQtyTextBox.Text), CInt(RepLargeFanQtyTextBox.Text), CInt(RepAltoQtyFanTextBox.Text), CInt(RepBajajQtyFanTextBox.Text), CInt(JalkeInwardFanTextBox.Text))
 
-            XML_DataTable.WriteFillupCSV(NowTimestamp, City, Name, CStr(Regular), CStr(KD), CStr(Odd), CStr(RRegular), CStr(RKD), CStr(JT), CStr(JR))
+            XML_DataTable.WriteFillupCSV(NowTimestamp, City, Name, CStr(Regular), CStr(KD), CStr(OddRate), CStr(RepRegular), CStr(RepKD), CStr(JalkeInward), CStr(JalkeRemaining))
 
             Dim CTS As Integer
             Try
@@ -272,7 +272,6 @@ Public Class FillupForm
             AllTransCheckBox.Enabled = False
             CheckBox1.Checked = False
             CheckBox1.Enabled = False
-            Dim FoundTransactions() As DataRow = (From inp In TransactionsTable Where inp.Field(Of String)("UniqueID") = SearchUniqueIDTextBox.Text).ToArray
             CityCombo.Enabled = False
             NameCombo.Enabled = False
             TabControl1.TabPages(0).Enabled = False
@@ -302,7 +301,7 @@ Public Class FillupForm
                 If (CityCombo.Text = "") And CityCombo.Items.Count Then
                     CityCombo.SelectedIndex = 0
                 Else
-                    CityCombo.SelectedItem = CType(CityCombo.Text, String)
+                    CityCombo.SelectedItem = CityCombo.Text
                 End If
 
             End If
@@ -324,7 +323,7 @@ Public Class FillupForm
                 If (NameCombo.Text = "") And NameCombo.Items.Count Then
                     NameCombo.SelectedIndex = 0
                 Else
-                    NameCombo.SelectedItem = CType(NameCombo.Text, String)
+                    NameCombo.SelectedItem = NameCombo.Text
                 End If
 
             End If

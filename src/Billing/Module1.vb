@@ -87,9 +87,9 @@ Module Module1
     End Function
 
     Public Function CalculateFanBill(ByVal FanRate As Single, ByVal SmallQty As Int32, ByVal LargeQty As Int32, ByVal AltoQty As Int32, ByVal BajajQty As Int32, ByVal RepSmallQty As Int32,
-                                     ByVal RepLargeQty As Int32, ByVal RepAltoQty As Int32, ByVal RepBajajRate As Single) As Single
+                                     ByVal RepLargeQty As Int32, ByVal RepAltoQty As Int32, ByVal RepBajajQty As Single) As Single
         ' All fan types share the single FanRate.
-        Dim FanTotal = (((SmallQty - RepSmallQty) + (LargeQty - RepLargeQty) + (AltoQty - RepAltoQty)) + (BajajQty - RepBajajRate)) * FanRate
+        Dim FanTotal = (((SmallQty - RepSmallQty) + (LargeQty - RepLargeQty) + (AltoQty - RepAltoQty)) + (BajajQty - RepBajajQty)) * FanRate
         Return FanTotal
     End Function
 
@@ -100,9 +100,9 @@ Module Module1
         Return jalkeRemaining
     End Function
 
-    Public Function CalculateFanJalke(ByVal SmallQty As Int32, ByVal LargeQty As Int32, ByVal AltoRegQty As Int32, ByVal BajajKDQty As Int32, ByVal RepSmall As Int32,
+    Public Function CalculateFanJalke(ByVal SmallQty As Int32, ByVal LargeQty As Int32, ByVal AltoQty As Int32, ByVal BajajQty As Int32, ByVal RepSmallQty As Int32,
                                       ByVal RepLargeQty As Int32, ByVal RepAltoQty As Int32, ByVal RepBajajQty As Int32, ByVal JalkeFanInQty As Int32) As Single
-        Dim FanJalkeRemaining = (((SmallQty - RepSmall) + (LargeQty - RepLargeQty) + (AltoRegQty - RepAltoQty) + (BajajKDQty - RepBajajQty)) - JalkeFanInQty)
+        Dim FanJalkeRemaining = (((SmallQty - RepSmallQty) + (LargeQty - RepLargeQty) + (AltoQty - RepAltoQty) + (BajajQty - RepBajajQty)) - JalkeFanInQty)
         Return FanJalkeRemaining
     End Function
 
@@ -145,7 +145,6 @@ Module Module1
                 ValueAfterHighest = 1
             End If
         End Try
-        Dim OldCustID = Tr.Item("CustomerID")
         Tr.Item("CustomerID") = CustNum
         Tr.Item("CustTransNum") = ValueAfterHighest
 

@@ -1,15 +1,15 @@
 Namespace Billing
 Module XML_DataTable
     'This Method writes CSV for Fillup transactions
-    Public Sub WriteFillupCSV(ByVal A As String, ByVal B As String, ByVal C As String, ByVal D As String, ByVal F As String, _
-                                    ByVal G As String, ByVal H As String, ByVal I As String, ByVal J As String, ByVal K As String)
+    Public Sub WriteFillupCSV(ByVal Timestamp As String, ByVal City As String, ByVal Name As String, ByVal RegularQty As String, ByVal KDQty As String, _
+                                    ByVal OddRate As String, ByVal RepRegularQty As String, ByVal RepKDQty As String, ByVal JalkeInward As String, ByVal JalkeRemaining As String)
         Dim FILE_NAME As String = "FillupTransactions.csv"
         ' Opening in append mode creates the file when it is missing. The relative name resolves
         ' against the current directory.
         Using objWriter As New System.IO.StreamWriter(FILE_NAME, True)
             ' Values are written without quotes, so a comma inside any argument shifts the later
             ' columns.
-            objWriter.WriteLine(String.Format("{0},{1},{2},{3},,{4},,{5},,{6},,{7},,{8},{9},", A, B, C, D, F, G, H, I, J, K))
+            objWriter.WriteLine(String.Format("{0},{1},{2},{3},,{4},,{5},,{6},,{7},,{8},{9},", Timestamp, City, Name, RegularQty, KDQty, OddRate, RepRegularQty, RepKDQty, JalkeInward, JalkeRemaining))
         End Using
     End Sub
     Public Function WriteTransactionsData(ByVal TransactionsTable As DataTable, Optional ByVal FileName As String = "TransactionsData.xml") As Boolean
