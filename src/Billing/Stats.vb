@@ -33,7 +33,7 @@ Public Class Stats
             ' Updates CurCust by reference. If no customer matches, it shows a message and leaves
             ' CurCust unchanged.
             FetchCustomer(CurCust)
-            Dim DR As DataRow = SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
+            SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
         End If
     End Sub
 
@@ -48,26 +48,24 @@ Public Class Stats
         For y = 0 To MonthwiseYears - 1
             ' CustIDTextBox.Text is converted to a number to compare with the UInt32 ID, so it
             ' must hold digits. The CustomerID column must be UInt32 for Field(Of UInt32).
-            Dim FilteTable = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
-            Dim FilteTable1 = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
-            Dim monthList As List(Of Integer) = FilteTable.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList
-            monthList.AddRange(FilteTable1.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList)
+            Dim YearRows = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
+            Dim monthList As List(Of Integer) = YearRows.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList
             ' Distinct keeps one row per month.
             For Each M As Integer In monthList.Distinct
-                Dim FilteTable2 = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month = M And inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
+                Dim PeriodRows = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month = M And inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
                 ' Every summed column must be Int32 with no DBNull, since Field(Of Integer) throws
                 ' on DBNull. Sum throws OverflowException if a total passes Integer.MaxValue.
-                Dim ArmatureQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
-                Dim FanQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
-                Dim ReplaceQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepRegularQty") + inp.Field(Of Integer)("RepKDQty")) _
-                     + FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepSmallQty") + inp.Field(Of Integer)("RepLargeQty") + inp.Field(Of Integer)("RepAltoQty") + inp.Field(Of Integer)("RepBajajQty"))
-                Dim ArmOddeQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("OddQty"))
-                Dim JalkeArmInQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureInward"))
-                Dim JalkeArmRemQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureRemaining"))
-                Dim JalkeFanInQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanInward"))
-                Dim JalkeFanRemQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanRemaining"))
-                Dim TotalBill = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalBill"))
-                Dim TotalReceit = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalReceit"))
+                Dim ArmatureQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
+                Dim FanQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
+                Dim ReplaceQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepRegularQty") + inp.Field(Of Integer)("RepKDQty")) _
+                     + PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepSmallQty") + inp.Field(Of Integer)("RepLargeQty") + inp.Field(Of Integer)("RepAltoQty") + inp.Field(Of Integer)("RepBajajQty"))
+                Dim ArmOddeQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("OddQty"))
+                Dim JalkeArmInQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureInward"))
+                Dim JalkeArmRemQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureRemaining"))
+                Dim JalkeFanInQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanInward"))
+                Dim JalkeFanRemQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanRemaining"))
+                Dim TotalBill = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalBill"))
+                Dim TotalReceit = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalReceit"))
                 ' For example, a bill of 5000 and a receipt of 3000 give a balance of 2000. Paying
                 ' more than was billed gives a negative balance.
                 Dim TotalBalance = TotalBill - TotalReceit
@@ -78,25 +76,23 @@ Public Class Stats
         Next
 
         'Year wise billing
-        Dim FilteTable4 = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year <= Now.Year - MonthwiseYears)
-        Dim FilteTable5 = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year <= Now.Year - MonthwiseYears)
+        Dim EarlierYearsRows = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year <= Now.Year - MonthwiseYears)
         ' These are the years at or before Now.Year - MonthwiseYears, exactly the ones without
         ' monthly rows. With the default of 1, that is every year before the current one.
-        Dim yearList As List(Of Integer) = FilteTable4.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year).Distinct.ToList
-        yearList.AddRange(FilteTable5.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year).Distinct.ToList)
+        Dim yearList As List(Of Integer) = EarlierYearsRows.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year).Distinct.ToList
         For Each Y As Integer In yearList.Distinct
-            Dim FilteTable2 = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Y)
-            Dim ArmatureQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
-            Dim FanQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
-            Dim ReplaceQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepRegularQty") + inp.Field(Of Integer)("RepKDQty")) _
-                 + FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepSmallQty") + inp.Field(Of Integer)("RepLargeQty") + inp.Field(Of Integer)("RepAltoQty") + inp.Field(Of Integer)("RepBajajQty"))
-            Dim ArmOddeQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("OddQty"))
-            Dim JalkeArmInQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureInward"))
-            Dim JalkeArmRemQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureRemaining"))
-            Dim JalkeFanInQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanInward"))
-            Dim JalkeFanRemQty = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanRemaining"))
-            Dim TotalBill = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalBill"))
-            Dim TotalReceit = FilteTable2.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalReceit"))
+            Dim PeriodRows = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of UInt32)("CustomerID") = CustIDTextBox.Text).Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Y)
+            Dim ArmatureQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
+            Dim FanQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
+            Dim ReplaceQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepRegularQty") + inp.Field(Of Integer)("RepKDQty")) _
+                 + PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("RepSmallQty") + inp.Field(Of Integer)("RepLargeQty") + inp.Field(Of Integer)("RepAltoQty") + inp.Field(Of Integer)("RepBajajQty"))
+            Dim ArmOddeQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("OddQty"))
+            Dim JalkeArmInQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureInward"))
+            Dim JalkeArmRemQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeArmatureRemaining"))
+            Dim JalkeFanInQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanInward"))
+            Dim JalkeFanRemQty = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("JalkeFanRemaining"))
+            Dim TotalBill = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalBill"))
+            Dim TotalReceit = PeriodRows.Sum(Function(inp As DataRow) inp.Field(Of Integer)("TotalReceit"))
             Dim TotalBalance = TotalBill - TotalReceit
             DGV.Rows.Add("Year " + Y.ToString, ArmatureQty, ArmOddeQty, FanQty, ReplaceQty, JalkeArmInQty, JalkeArmRemQty, JalkeFanInQty, JalkeFanRemQty, TotalBill, TotalReceit, TotalBalance)
         Next
@@ -112,10 +108,8 @@ Public Class Stats
         ' A MonthwiseYears below 1 gives no monthly rows and puts every year up to the current one
         ' into the yearly rows.
         For y = 0 To MonthwiseYears - 1
-            Dim FilteTable = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
-            Dim FilteTable1 = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
-            Dim monthList As List(Of Integer) = FilteTable.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList
-            monthList.AddRange(FilteTable1.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList)
+            Dim YearRows = From inp As DataRow In ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y)
+            Dim monthList As List(Of Integer) = YearRows.Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month).Distinct.ToList
             For Each M As Integer In monthList.Distinct
                 Dim ArmatureQty = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month = M And inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y).Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
                 Dim FanQty = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Month = M And inp.Field(Of DateTime)("Timestamp").Year = Now.Year - y).Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
@@ -135,7 +129,6 @@ Public Class Stats
 
         'Year wise billing
         Dim yearList As List(Of Integer) = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year <= Now.Year - MonthwiseYears).Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year).Distinct.ToList
-        yearList.AddRange(ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year <= Now.Year - MonthwiseYears).Select(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year).Distinct.ToList)
         For Each Y As Integer In yearList.Distinct
             Dim ArmatureQty = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Y).Sum(Function(inp As DataRow) inp.Field(Of Integer)("RegularQty") + inp.Field(Of Integer)("KDQty"))
             Dim FanQty = ArmTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of DateTime)("Timestamp").Year = Y).Sum(Function(inp As DataRow) inp.Field(Of Integer)("SmallQty") + inp.Field(Of Integer)("LargeQty") + inp.Field(Of Integer)("AltoQty") + inp.Field(Of Integer)("BajajQty"))
@@ -158,18 +151,18 @@ Public Class Stats
         If CityRadioButton.Checked Then
             NameRadioButton.Checked = False
             ' Distinct keeps each city once even when several customers share it.
-            Dim nameList2 As String() = CustomerTable.AsEnumerable.Select(Function(inp As DataRow) inp.Field(Of String)("City")).Distinct.ToArray
+            Dim cityList As String() = CustomerTable.AsEnumerable.Select(Function(inp As DataRow) inp.Field(Of String)("City")).Distinct.ToArray
             CityCombo.Items.Clear()
-            CityCombo.Items.AddRange(nameList2)
+            CityCombo.Items.AddRange(cityList)
         End If
     End Sub
 
     Private Sub NameRadioButton_CheckedChanged(sender As Object, e As EventArgs) Handles NameRadioButton.CheckedChanged
         If NameRadioButton.Checked Then
             CityRadioButton.Checked = False
-            Dim nameList1 As String() = CustomerTable.AsEnumerable.Select(Function(inp As DataRow) inp.Field(Of String)("Name")).Distinct.ToArray
+            Dim nameList As String() = CustomerTable.AsEnumerable.Select(Function(inp As DataRow) inp.Field(Of String)("Name")).Distinct.ToArray
             NameCombo.Items.Clear()
-            NameCombo.Items.AddRange(nameList1)
+            NameCombo.Items.AddRange(nameList)
         End If
     End Sub
 
@@ -189,8 +182,8 @@ Public Class Stats
             NameCombo.Items.Clear()
             ' Names are not de-duplicated, so two customers with the same name in one city appear
             ' twice and both resolve to the first match.
-            Dim idList2 As String() = CustomerTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of String)("City") = CityCombo.Text).Select(Function(inp As DataRow) inp.Field(Of String)("Name")).ToArray
-            NameCombo.Items.AddRange(idList2)
+            Dim nameList As String() = CustomerTable.AsEnumerable.Where(Function(inp As DataRow) inp.Field(Of String)("City") = CityCombo.Text).Select(Function(inp As DataRow) inp.Field(Of String)("Name")).ToArray
+            NameCombo.Items.AddRange(nameList)
             ' Throws if the chosen city has no names. It fires NameCombo_SelectedIndexChanged,
             ' which in city mode only writes the ID.
             NameCombo.SelectedIndex = 0
@@ -235,7 +228,7 @@ Public Class Stats
         End If
         If FormLoaded Then
             ' The grid is rebuilt for the view shown: all customers, or the chosen one.
-            Dim DR As DataRow = If(AllTransCheckBox.Checked, AllSalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text)), SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text)))
+            If AllTransCheckBox.Checked Then AllSalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text)) Else SalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
         End If
     End Sub
 
@@ -245,7 +238,7 @@ Public Class Stats
             ' Hiding Panel2 keeps CustIDTextBox's value, which the uncheck branch reuses.
             Panel1.Enabled = False
             Panel2.Visible = False
-            Dim DR As DataRow = AllSalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
+            AllSalesStats(DataGridView1, TransactionsTable, CInt(TextBox1.Text))
         Else
             Label5.Visible = False
             Panel1.Enabled = True
