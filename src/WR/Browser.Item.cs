@@ -335,8 +335,7 @@ namespace WR
                 }
                 if (inframe)
                 {
-                    object fr = doc_.Window;
-                    HtmlWindow hw = fr as HtmlWindow;
+                    HtmlWindow hw = doc_.Window;
                     if (hw != null)
                     {
                         foreach (object fra in hw.Frames)
@@ -392,9 +391,8 @@ namespace WR
             Item item = new Item();
             if (doc_ != null)
             {
-                foreach (HtmlElement r in doc_.All)
+                foreach (HtmlElement hed in doc_.All)
                 {
-                    HtmlElement hed = (HtmlElement)r;
                     if (compare(hed.Id, oper, val)) item.Elements.Add(hed);
                 }
                 return item;
