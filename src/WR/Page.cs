@@ -33,9 +33,7 @@ namespace WR
 				{
 					for(int i = 0; i < cnt; i++)
 					{
-						HtmlDocument d = doc_.Window.Frames[i].Document;
-						string name = doc_.Window.Frames[i].Name;
-						lst.Add(new Item(d));
+						lst.Add(new Item(doc_.Window.Frames[i].Document));
 					}
 				}
 				return lst.ToArray();
@@ -125,8 +123,7 @@ namespace WR
 		}
 		public void DoActions(string actions)
 		{
-			string[] awt = actions.Split(new string[]{";"},StringSplitOptions.RemoveEmptyEntries);
-			DoActions(awt);
+			DoActions(actions.Split(new string[]{";"},StringSplitOptions.RemoveEmptyEntries));
 		}
 		/// <summary>
 		/// Format is "cmd: item value". The command before the colon is lower-cased. Text without a
