@@ -135,20 +135,20 @@ namespace WR
 			int j = action.IndexOf(":");
 			if(j > 0)
 			{
-				string ws = action.Substring(0,j).Trim().ToLower();
+				string cmd = action.Substring(0,j).Trim().ToLower();
 				action = action.Substring(j+1).Trim();
 				j = action.IndexOf(' ');
 				if(j > 0)
 				{
-					string fld = action.Substring(0,j).Trim();
-					string name = action.Substring(j).Trim();
-					o = DoAction( fld, ws, name);
+					string getas = action.Substring(0,j).Trim();
+					string value = action.Substring(j).Trim();
+					o = DoAction( getas, cmd, value);
 				}
 				else
 				{
 					// A result without a value is discarded, so only the "item value" form returns
 					// something.
-					DoAction( action, ws, "");
+					DoAction( action, cmd, "");
 				}
 			}
 			return o;
