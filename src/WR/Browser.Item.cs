@@ -368,16 +368,16 @@ namespace WR
         public static HtmlElement[] GetByTag(HtmlElement element, string tag)
         {
             List<HtmlElement> all = new List<HtmlElement>();
-            foreach (HtmlElement iterator in element.Children)
+            foreach (HtmlElement child in element.Children)
             {
-                if (iterator.TagName == null || iterator.TagName == "")
+                if (child.TagName == null || child.TagName == "")
                 {
                     continue;
                 }
 
-                if (iterator.TagName.ToUpper() == tag.ToUpper())
-                    all.Add(iterator);
-                all.AddRange(GetByTag(iterator, tag));
+                if (child.TagName.ToUpper() == tag.ToUpper())
+                    all.Add(child);
+                all.AddRange(GetByTag(child, tag));
 
             }
             return all.ToArray();
