@@ -262,8 +262,7 @@ namespace WR
         // reset title based on navigation info
         private void ResetTitle()
         {
-            string ct = DateTime.Now.ToString();
-            SetTitle(ct + "   " + progress_ + "%");
+            SetTitle(DateTime.Now.ToString() + "   " + progress_ + "%");
         }
         private void Navigating(object sender, WebBrowserNavigatingEventArgs e)
         {
