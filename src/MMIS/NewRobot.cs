@@ -86,8 +86,7 @@ namespace MMIS
             {
                 rec = null;
                 res = null;
-                string t = Text;
-                XmlTextReader reader = new XmlTextReader(t, XmlNodeType.Element, null);
+                XmlTextReader reader = new XmlTextReader(Text, XmlNodeType.Element, null);
                 // With no resolver, no external entities or DTDs are fetched while reading.
                 reader.XmlResolver = null;
                 while (reader.Read())
@@ -208,7 +207,6 @@ namespace MMIS
                             foreach (HtmlElement el in res.Elements)
                             {
                                 string file = el.GetAttribute("href");
-                                string name = el.InnerHtml;
                                 browser_.DownloadFile = true;
                                 browser_.Goto(file, 100);
                                 // Only the first matching report is opened.
