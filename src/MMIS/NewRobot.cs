@@ -180,7 +180,7 @@ namespace MMIS
         public class RemitanceManager
         {
             NewRobot browser_ = null;
-            public RemitanceManager(NewRobot mgr) { browser_ = mgr; }
+            public RemitanceManager(NewRobot browser) { browser_ = browser; }
             public bool Goto(DateTime from, DateTime to, Dictionary<string, string> links)
             {
                 bool signedin = browser_.Home();
@@ -225,7 +225,7 @@ namespace MMIS
         public class EligibilityManager
         {
             NewRobot browser_ = null;
-            public EligibilityManager(NewRobot mgr) { browser_ = mgr; }
+            public EligibilityManager(NewRobot browser) { browser_ = browser; }
             public bool Request(string provider, string medicaid, DateTime date)
             {
                 if (browser_.provider_ != provider) return false; // not logged for this provider
