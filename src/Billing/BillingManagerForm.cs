@@ -45,8 +45,8 @@ namespace Billing
                 // The lock-in provider is matched on the National value equal to the lock-in
                 // ReferenceID; when no provider matches, the cell is left empty.
                 var lockInProvider = lockIn == null ? null : RemoteServer.Provider.All.FirstOrDefault(p=>p.National == lockIn.ReferenceID);
-                var paProviders = service.Where(s => s.Pa != null).Select(s => s.Pa.Provider as Claiming.PAProvider).Distinct().ToList();
-                var pas = service.Where(s => s.Pa != null).Select(s => s.Pa as Claiming.PAPA).Distinct().ToList();
+                var paProviders = service.Where(s => s.Pa != null).Select(s => s.Pa.Provider).Distinct().ToList();
+                var pas = service.Where(s => s.Pa != null).Select(s => s.Pa).Distinct().ToList();
                 var totalUnits = service.Sum(s => s.Units);
                 var toBill = service.Sum(s => s.ToBill);
                 var paid = service.Sum(s => s.Paid);
@@ -87,7 +87,6 @@ namespace Billing
             Excel.Application xlAppToExport = null;
             Excel.Workbook xlWorkBookToExport = null;
             Excel.Worksheet xlWorkSheetToExport = null;
-            Excel.Range CellRange = null;
 
             // Excel is made visible before any cell is written, so the user watches the sheet
             // fill; nothing here closes it or releases the COM objects, so the workbook stays open
