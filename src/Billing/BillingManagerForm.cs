@@ -98,11 +98,11 @@ namespace Billing
             
             // Q is the 17th column, matching the 17 header cells and the 17 values added to each
             // row below; a new column needs this bound and the headers moved with it.
-            string fora = "Q1"; 
-            xlWorkSheetToExport.get_Range("A1", fora).Font.Bold = true;
+            string lastHeaderCell = "Q1"; 
+            xlWorkSheetToExport.get_Range("A1", lastHeaderCell).Font.Bold = true;
             // Columns A through Q are set to text format before any data is written; setting the
             // format afterwards would not undo Excel's conversion of values already entered.
-            xlWorkSheetToExport.get_Range("A1", fora).EntireColumn.NumberFormat = "@";
+            xlWorkSheetToExport.get_Range("A1", lastHeaderCell).EntireColumn.NumberFormat = "@";
             xlWorkSheetToExport.Cells[1, 1] = "";
             xlWorkSheetToExport.Cells[1, 2] = "Name";
             xlWorkSheetToExport.Cells[1, 3] = "Medicaid";
@@ -131,7 +131,7 @@ namespace Billing
                     xlWorkSheetToExport.Cells[i + 2, j + 1] = " " + list[i][j] + " ";
                 }
             }
-            xlWorkSheetToExport.get_Range("A1", fora).EntireColumn.AutoFit();
+            xlWorkSheetToExport.get_Range("A1", lastHeaderCell).EntireColumn.AutoFit();
         }
         private void button41_Click(object sender, EventArgs e)
         {
