@@ -16,7 +16,7 @@ namespace Billing {
 				var lastLockInProvider = lockIn == null ? null
 					: KDC.RemoteServer.Provider.All.FirstOrDefault(x => x.ProviderId == lockIn.To || x.GroupId == lockIn.To || x.TINNumber == lockIn.To);
 				// Only billed lines with a positive PAId contribute authorizations. Distinct drops
-				// repeated Info values shared by several lines.
+				// repeated Pa values shared by several lines.
 				var paProviders = service.Where(x => x.Bill && x.Pa != null && x.Pa.PAId > 0).Select(x => x.Pa).Distinct().ToList();
 				var services = service.Where(s => s.Bill).ToList();
 				// Units, amounts and aid types cover every line in the group, billed or not.
