@@ -45,8 +45,8 @@ namespace Billing
             this.resetRemittanceErrorsToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.resetPAListToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.resetRatesToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
+            this.resetLockInsToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.resetEligibilityToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
-            this.resetEligibilityToolStripMenuItem1 = new System.Windows.Forms.ToolStripMenuItem();
             this.resetAllToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.tasksToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
             this.removeAllTasksToolStripMenuItem = new System.Windows.Forms.ToolStripMenuItem();
@@ -186,8 +186,8 @@ namespace Billing
             this.resetRemittanceErrorsToolStripMenuItem,
             this.resetPAListToolStripMenuItem,
             this.resetRatesToolStripMenuItem,
+            this.resetLockInsToolStripMenuItem,
             this.resetEligibilityToolStripMenuItem,
-            this.resetEligibilityToolStripMenuItem1,
             this.resetAllToolStripMenuItem});
             this.resetToolStripMenuItem.Name = "resetToolStripMenuItem";
             this.resetToolStripMenuItem.Size = new System.Drawing.Size(60, 20);
@@ -235,19 +235,19 @@ namespace Billing
             this.resetRatesToolStripMenuItem.Text = "Rates";
             this.resetRatesToolStripMenuItem.Click += new System.EventHandler(this.resetRatesToolStripMenuItem_Click);
             // 
+            // resetLockInsToolStripMenuItem
+            // 
+            this.resetLockInsToolStripMenuItem.Name = "resetLockInsToolStripMenuItem";
+            this.resetLockInsToolStripMenuItem.Size = new System.Drawing.Size(220, 22);
+            this.resetLockInsToolStripMenuItem.Text = "Lock-Ins";
+            this.resetLockInsToolStripMenuItem.Click += new System.EventHandler(this.resetLockInsToolStripMenuItem_Click);
+            // 
             // resetEligibilityToolStripMenuItem
             // 
             this.resetEligibilityToolStripMenuItem.Name = "resetEligibilityToolStripMenuItem";
             this.resetEligibilityToolStripMenuItem.Size = new System.Drawing.Size(220, 22);
-            this.resetEligibilityToolStripMenuItem.Text = "Lock-Ins";
+            this.resetEligibilityToolStripMenuItem.Text = "Eligibility";
             this.resetEligibilityToolStripMenuItem.Click += new System.EventHandler(this.resetEligibilityToolStripMenuItem_Click);
-            // 
-            // resetEligibilityToolStripMenuItem1
-            // 
-            this.resetEligibilityToolStripMenuItem1.Name = "resetEligibilityToolStripMenuItem1";
-            this.resetEligibilityToolStripMenuItem1.Size = new System.Drawing.Size(220, 22);
-            this.resetEligibilityToolStripMenuItem1.Text = "Eligibility";
-            this.resetEligibilityToolStripMenuItem1.Click += new System.EventHandler(this.resetEligibilityToolStripMenuItem1_Click);
             // 
             // resetAllToolStripMenuItem
             // 
@@ -637,8 +637,8 @@ namespace Billing
         private System.Windows.Forms.ToolStripMenuItem resetRemittanceErrorsToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem resetPAListToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem resetRatesToolStripMenuItem;
+        private System.Windows.Forms.ToolStripMenuItem resetLockInsToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem resetEligibilityToolStripMenuItem;
-        private System.Windows.Forms.ToolStripMenuItem resetEligibilityToolStripMenuItem1;
         private System.Windows.Forms.ToolStripMenuItem resetAllToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem tasksToolStripMenuItem;
         private System.Windows.Forms.ToolStripMenuItem removeAllTasksToolStripMenuItem;

@@ -100,11 +100,11 @@ namespace Billing {
 			eSheet.ResetRates();
 		}
 
-		private void resetEligibilityToolStripMenuItem_Click(object sender, EventArgs e) {
+		private void resetLockInsToolStripMenuItem_Click(object sender, EventArgs e) {
 			MedicaidEligibility.LockIn.Reset();
 		}
 
-		private void resetEligibilityToolStripMenuItem1_Click(object sender, EventArgs e) {
+		private void resetEligibilityToolStripMenuItem_Click(object sender, EventArgs e) {
 			MedicaidEligibility.Reset();
 		}
 	}
