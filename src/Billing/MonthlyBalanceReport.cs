@@ -60,8 +60,7 @@ namespace Billing
             DT first = dt.AddDays(1 - dt.Day);
             DT last = first.AddMonths(1).AddDays(-1);
             int days = (last - first).Days;
-            int mid = days == 28 ? 14 : 15;
-            return mid;
+            return days == 28 ? 14 : 15;
         }
         /// <summary>
         /// Fills result with, per start day, the claim sum per remittance date. Unremitted claims
@@ -131,7 +130,7 @@ namespace Billing
         public MonthlyBalanceReport(DT from, DT to, IDbConnection conn, string medicaid = null)
         {
             List<DT[]> lst = CreateBiMonth(from, to);
-            bool ok = LoadPaymentsByDay(from, to, conn, daily_, medicaid);
+            LoadPaymentsByDay(from, to, conn, daily_, medicaid);
             Client.MedDict_t medlist = new Client.MedDict_t();
             Client.Load(conn, medlist);
             // The keys are copied first so the dictionary can be changed while looping. With a
