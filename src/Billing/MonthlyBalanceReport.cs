@@ -271,7 +271,7 @@ namespace Billing
             page = AddPage();
             row = 0;
             // Summary: one row per remittance key, with its total and a line per period.
-            foreach (string medWhat in bydate_.Keys)
+            foreach (string raDate in bydate_.Keys)
             {
                 if (row >= rowMax)
                 {
@@ -280,12 +280,12 @@ namespace Billing
                 }
                 double total = 0;
                 List<string> items = new List<string>();
-                foreach (DT[] dts in bydate_[medWhat].Keys)
+                foreach (DT[] dts in bydate_[raDate].Keys)
                 {
-                    total += bydate_[medWhat][dts];
-                    items.Add(DTime.IntervalText(dts[0], dts[1]) + ":  $" + Math.Round(bydate_[medWhat][dts],2));
+                    total += bydate_[raDate][dts];
+                    items.Add(DTime.IntervalText(dts[0], dts[1]) + ":  $" + Math.Round(bydate_[raDate][dts],2));
                 }
-                page.Table.Append(medWhat, "$" + Math.Round(total, 2),string.Join("\n",items.ToArray()));
+                page.Table.Append(raDate, "$" + Math.Round(total, 2),string.Join("\n",items.ToArray()));
                 // A multi-line cell counts as one row per line toward the page limit.
                 if(items.Count > 1) row += items.Count-1;
                 row ++;
